@@ -1,11 +1,11 @@
 Option Explicit On
 
-Imports WELRITOReadCavityData965
+Imports VESTReadCavityData965
 Imports SolidWorks.Interop.sldworks
 
-Imports WelritoLocalization.CLocalization
-Imports WELRITODrawingGenerator965.CommonEnumsAndFunctions
-Imports WELRITOCreateViews965
+Imports VestLocalization.CLocalization
+Imports VESTDrawingGenerator965.CommonEnumsAndFunctions
+Imports VESTCreateViews965
 Partial Public Class CAutoDimImpl
 
     ''' <summary>

@@ -58,6 +58,9 @@ Partial Public Class CAutoDimImpl
     Private oPtsOnOtherSide As Collection
     Private oOtherEdge, oTPt1, oTPt2 As MathPoint
     Private oModelDocExtension As ModelDocExtension
+    Private oCavityData As VESTReadCavityData965.Extensions.classes.CavityData
+    Private oUtility As VESTReadCavityData965.Extensions.classes.Utility
+    Private oLayoutVariables As VESTReadCavityData965.Extensions.classes.LayoutVariables
     Private vNameArr As Object
     Private CurrentArrowStyle As SolidWorks.Interop.swconst.swArrowStyle_e
     Private vOutLine As Object

@@ -2,8 +2,8 @@
 
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
-Imports WelritoLocalization
-Imports WELRITOReadCavityData965.Extensions.classes
+Imports VestLocalization
+Imports VESTReadCavityData965.Extensions.classes
 
 #End Region
 

@@ -99,6 +99,7 @@ Partial Public Class CAutoDimImpl
 
         ' Each collection is created empty here, so later code can add to it without a null check.
         oFPSketchCollection = New Collection
+        oFPSketchCollectionFaceName = New Collection
         oCavitySelectionSketchCollection = New Collection
         oCavityFaceNameCollection = New Collection
         oFootPrintEnvelopeSketchCollection = New Collection

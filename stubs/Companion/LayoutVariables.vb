@@ -1,0 +1,79 @@
+' Stand-in for the companion layout-variables class (VESTReadCavityData965.Extensions.classes.LayoutVariables):
+' the part behind a drawing, its length unit, the virtual-design test, the manifold origin codes and cavity lookup.
+Namespace VESTReadCavityData965.Extensions.classes
+
+    Public Class LayoutVariables
+        Private ReadOnly app As SldWorks
+        Private ReadOnly doc As ModelDoc2
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal swApp As SldWorks, ByVal oDoc As ModelDoc2)
+            app = swApp : doc = oDoc
+        End Sub
+
+        ' Origin codes. ManifoldOrigin is a block corner code for GetOriginPtFromBlock ("1" = xmin, ymax, zmax);
+        ' each per-view code "1".."4" picks a corner of that view, and "1" is the view's lower-left corner in
+        ' every face view (the block extends right and up from it). They are the same for every part.
+        Public ReadOnly Property ManifoldOrigin As String = "1"
+        Public ReadOnly Property ManifoldOriginTopView As String = "1"
+        Public ReadOnly Property ManifoldOriginFrontView As String = "1"
+        Public ReadOnly Property ManifoldOriginBottomView As String = "1"
+        Public ReadOnly Property ManifoldOriginLeftView As String = "1"
+        Public ReadOnly Property ManifoldOriginRightView As String = "1"
+        Public ReadOnly Property ManifoldOriginRearView As String = "1"
+
+        ''' <summary>The part (or assembly) the drawing's views reference: the first view that has one.</summary>
+        Public Function GetAssociatedPartDocument(ByVal oDrawingDoc As ModelDoc2) As ModelDoc2
+            If oDrawingDoc Is Nothing Then Return Nothing
+            Dim drw As DrawingDoc = oDrawingDoc
+            Dim v As SolidWorks.Interop.sldworks.View = drw.GetFirstView
+            Do While v IsNot Nothing
+                If v.ReferencedDocument IsNot Nothing Then Return v.ReferencedDocument
+                v = v.GetNextView
+            Loop
+            Return Nothing
+        End Function
+
+        ''' <summary>The length unit the add-in works in for the part: swINCHES for an inch-based part, else swMM.</summary>
+        Public Function getMDToolsUnitOfMeasurement(ByVal swApp As SldWorks, ByVal oDoc As ModelDoc2, ByVal bPartUnit As Boolean) As swLengthUnit_e
+            If oDoc Is Nothing Then Return swLengthUnit_e.swMM
+            If CType(oDoc.GetUnits()(0), swLengthUnit_e) = swLengthUnit_e.swINCHES Then Return swLengthUnit_e.swINCHES
+            Return swLengthUnit_e.swMM
+        End Function
+
+        ''' <summary>"Inch" for an inch part, else "Metric".</summary>
+        Public Function GetDatabaseUnit(ByVal swApp As SldWorks, ByVal oDoc As ModelDoc2) As String
+            If getMDToolsUnitOfMeasurement(swApp, oDoc, True) = swLengthUnit_e.swINCHES Then Return "Inch"
+            Return "Metric"
+        End Function
+
+        ''' <summary>True when the part carries the virtual-design attribute (feature VESTVIRTUALPART, parameter
+        ''' Virtual = "Virtual"), as CommonFunctions.StoreVirtualPartAttribute writes it.</summary>
+        Public Shared Function IsVirtualMode(ByVal swApp As SldWorks, ByVal oDoc As ModelDoc2, ByVal bShowMessage As Boolean) As Boolean
+            If oDoc Is Nothing Then Return False
+            Dim f As Feature = oDoc.FeatureByName("VESTVIRTUALPART")
+            If f Is Nothing Then Return False
+            Dim a As SolidWorks.Interop.sldworks.Attribute = f.GetSpecificFeature2
+            If a Is Nothing Then Return False
+            Dim p As Parameter = a.GetParameter("Virtual")
+            Return p IsNot Nothing AndAlso UCase(Trim(p.GetStringValue)) = "VIRTUAL"
+        End Function
+
+        ''' <summary>The cavity ("RevCut") whose CavityID equals the GUID, read in metres and prepared; else Nothing.</summary>
+        Public Function GetCavityDataWithGUID(ByVal swApp As SldWorks, ByVal oDoc As ModelDoc2, ByVal guid As String) As CavityData
+            If oDoc Is Nothing OrElse Trim(guid) = "" Then Return Nothing
+            Dim f As Feature = oDoc.FirstFeature
+            Do While f IsNot Nothing
+                If f.GetTypeName = "RevCut" Then
+                    Dim cd As New CavityData(swApp, f, oDoc)
+                    If cd.PrepareCavityForRead AndAlso UCase(cd.CavityID) = UCase(Trim(guid)) Then Return cd
+                End If
+                f = f.GetNextFeature
+            Loop
+            Return Nothing
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,26 @@
+' Job 10: text and number helpers of CommonFunctions and MAutoDim.
+Public Class TextHelperTests
+
+    <Fact>
+    Public Sub CDoubleReadsMixedAndSimpleFractions()
+        Assert.Equal(1.5, CommonFunctions.CDouble("1-1/2"))
+        Assert.Equal(0.75, CommonFunctions.CDouble("3/4"))
+    End Sub
+
+    <Fact>
+    Public Sub IsGreaterInPositionComparesNumberPartsByValue()
+        Assert.True(CommonFunctions.IsGreaterInPosition("P10", "P9"))
+        Assert.False(CommonFunctions.IsGreaterInPosition("P9", "P10"))
+    End Sub
+
+    <Fact>
+    Public Sub UCaseNOfNothingIsEmpty()
+        Assert.Equal("", CommonFunctions.UCaseN(Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub EvaluateCircleDiaReadsMixedFraction()
+        Assert.Equal(10 + 10 / 64, MAutoDim.evaluateCircleDia("10-10/64"))
+    End Sub
+
+End Class
