@@ -23,8 +23,8 @@ Public Class FAutoDimension
 #Region "Member Variables"
 
     ''' <summary>
-    ''' Set only when the constructor accepts a drawing; used for preference toggles, dialog
-    ''' parenting and returning focus to the application window.
+    ''' Set for any document, so that ShowForm can parent the dialog that Load then closes; used
+    ''' for preference toggles, dialog parenting and returning focus to the application window.
     ''' </summary>
     Private SWAppObj As SldWorks
     ''' <summary>
@@ -94,10 +94,9 @@ Public Class FAutoDimension
 
         ' Both references must be present; otherwise no field is set and the form closes on Load.
         If value IsNot Nothing And oDocument IsNot Nothing Then
-            ' Only drawing documents go on; a part or assembly leaves SWAppObj and oDrawingDoc
-            ' unset.
+            ' Only drawing documents go on; a part or assembly leaves oDrawingDoc unset.
+            SWAppObj = value
             If oDocument.GetType = swDocumentTypes_e.swDocDRAWING Then
-                SWAppObj = value
                 oDrawingDoc = oDocument
                 'CHECK ACCESS
                 If MAutoDim.IsOperationAllowed(SWAppObj, AccessCode) Then

@@ -14,7 +14,15 @@ Namespace VestLocalization
             For Each dir As String In {IO.Path.GetDirectoryName(GetType(ResManager).Assembly.Location), AppDomain.CurrentDomain.BaseDirectory}
                 If dir <> "" AndAlso IO.File.Exists(IO.Path.Combine(dir, FileName)) Then path = IO.Path.Combine(dir, FileName) : Exit For
             Next
-            If path Is Nothing Then Exit Sub
+            If path IsNot Nothing Then Load(path)
+        End Sub
+
+        ''' <summary>Reads the given strings file (another language) instead of the one beside the add-in.</summary>
+        Public Sub New(ByVal path As String)
+            Load(path)
+        End Sub
+
+        Private Sub Load(ByVal path As String)
             Dim root As Xml.Linq.XElement = Xml.Linq.XElement.Load(path)
             For Each e As Xml.Linq.XElement In root.Elements("string")
                 strings(CStr(e.Attribute("key"))) = e.Value
