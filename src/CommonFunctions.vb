@@ -184,7 +184,7 @@ Public Module CommonFunctions
 
     ''' <summary>
     ''' Runs the same save-and-restrict sequence as SetCavitySelectionFilters, but the only active
-    ''' filter is selection type 49.
+    ''' filter is vertices (selection type 3).
     ''' </summary>
     Sub SetVertexSelectionFilters(ByVal swAppObj As SldWorks)
         Dim swSelectionFilterTypes(0) As Integer
@@ -193,7 +193,7 @@ Public Module CommonFunctions
             vCurrentSelectionFilter = swAppObj.GetSelectionFilters
             bCurrentSelectionFilterStatus = swAppObj.GetApplySelectionFilter
             swAppObj.SetSelectionFilters(vCurrentSelectionFilter, False)
-            swSelectionFilterTypes(0) = 49
+            swSelectionFilterTypes(0) = 3 'swSelVERTICES
             swAppObj.SetUserPreferenceToggle(swUserPreferenceToggle_e.swSelectionThruTransparency, True)
             swAppObj.SetSelectionFilters(swSelectionFilterTypes, True)
             swAppObj.SetApplySelectionFilter(True)
@@ -336,7 +336,8 @@ Public Module CommonFunctions
     Sub ResetSelectionFilters(ByVal swAppObj As SldWorks)
         If swAppObj Is Nothing = False Then
             swAppObj.SetUserPreferenceToggle(swUserPreferenceToggle_e.swSelectionThruTransparency, bEnableSelectionThruTransparency)
-            swAppObj.SetSelectionFilters(vCurrentSelectionFilter, bCurrentSelectionFilterStatus)
+            swAppObj.SetSelectionFilters(swAppObj.GetSelectionFilters, False)
+            swAppObj.SetSelectionFilters(vCurrentSelectionFilter, True)
             swAppObj.SetApplySelectionFilter(bCurrentSelectionFilterStatus)
         End If
     End Sub
@@ -1696,7 +1697,7 @@ Public Module CommonFunctions
                                 ConvertCurrentUnitPressureToOtherUnits = NewPressureValue.ToString & ";" & GetpartPressureUnit(oApp, oModel).Trim
                             Else
                                 Dim Util As New VESTReadCavityData965.Extensions.classes.Utility
-                                ConvertCurrentUnitPressureToOtherUnits = Util.ConvertPressureValue(NewPressureValue, GetpartPressureUnit(oApp, oModel).Trim, strPressureUnit).ToString & ";" & GetpartPressureUnit(oApp, oModel).Trim
+                                ConvertCurrentUnitPressureToOtherUnits = Util.ConvertPressureValue(NewPressureValue, GetpartPressureUnit(oApp, oModel).Trim, strPressureUnit).ToString & ";" & strPressureUnit
                                 Util = Nothing
                             End If
                         Else
@@ -1714,7 +1715,7 @@ Public Module CommonFunctions
                                     ConvertCurrentUnitPressureToOtherUnits = CDbl(NewPressureValue).ToString & ";" & GetpartPressureUnit(oApp, oModel).Trim
                                 Else
                                     Dim Util As New VESTReadCavityData965.Extensions.classes.Utility
-                                    ConvertCurrentUnitPressureToOtherUnits = Util.ConvertPressureValue(NewPressureValue, GetpartPressureUnit(oApp, oModel).Trim, strPressureUnit).ToString & ";" & GetpartPressureUnit(oApp, oModel).Trim
+                                    ConvertCurrentUnitPressureToOtherUnits = Util.ConvertPressureValue(NewPressureValue, GetpartPressureUnit(oApp, oModel).Trim, strPressureUnit).ToString & ";" & strPressureUnit
                                     Util = Nothing
                                 End If
                             Else
@@ -2041,6 +2042,7 @@ Public Module CommonFunctions
 
             ' For an existing attribute feature, only the presence of each parameter is checked;
             ' no value is written.
+            swAttrDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
             swAttr = swFeat.GetSpecificFeature2
             ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALCAVITIES)
             If ParamStr Is Nothing Then

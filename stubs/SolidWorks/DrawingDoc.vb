@@ -3,7 +3,6 @@
 ' box edges and corners and the points of the part's sketches that are not hidden in the view; ordinate and
 ' linear dimensions become annotations on the current layer. DimensionReport lists them.
 
-
 Namespace SolidWorks.Interop.sldworks
 
     Public Class DrawingDoc
@@ -86,6 +85,7 @@ Namespace SolidWorks.Interop.sldworks
             Dim sb As New System.Text.StringBuilder()
             For Each v As View In Views
                 Dim unit As swLengthUnit_e = If(v.Part IsNot Nothing, v.Part.LengthUnit, LengthUnit)
+                If v.Annotations.Count = 0 Then sb.AppendLine(v.Name & ": no dimensions")
                 For Each a As Annotation In v.Annotations
                     sb.AppendLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0}: {1} {2:0.###} {3}, layer {4}",
                         v.Name, a.DimensionKind, FromMetres(a.Value, unit), UnitLabel(unit), If(a.Layer = "", "-", a.Layer)))

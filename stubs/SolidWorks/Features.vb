@@ -282,12 +282,10 @@ Namespace SolidWorks.Interop.sldworks
     End Class
 
     Public Class AttributeDef
-        Private ReadOnly defName As String
         Private ReadOnly paramNames As New List(Of String)
         Private registered As Boolean
 
-        Friend Sub New(ByVal name As String)
-            defName = name
+        Friend Sub New()
         End Sub
 
         Public Function AddParameter(ByVal nameIn As String, ByVal type As Integer, ByVal defaultValue As Double, ByVal options As Integer) As Boolean

@@ -3,7 +3,6 @@
 ' Bookkeeping calls (zoom, redraw, rebuild, undo steps, pick mode, add-to-database flags) keep their state in
 ' public properties that hosts and tests can read.
 
-
 Namespace SolidWorks.Interop.sldworks
 
     Public Class ModelDoc2

@@ -8,7 +8,6 @@
 '     <drawing path> <sheet name [width height]> <view name orientation|rotation scale x y/> </sheet> </drawing>
 '   </model>
 
-
 Namespace SolidWorks.Interop.sldworks
 
     Friend Module ModelFile

@@ -2,7 +2,6 @@
 ' Entry point for hosts and tests: New SldWorks(), then OpenModelFile(path), which loads the XML model file
 ' (part + drawing) and makes the drawing the active document.
 
-
 Namespace SolidWorks.Interop.sldworks
 
     Public Class SldWorks
@@ -120,7 +119,7 @@ Namespace SolidWorks.Interop.sldworks
         End Property
 
         Public Function DefineAttribute(ByVal name As String) As AttributeDef
-            Return New AttributeDef(name)
+            Return New AttributeDef()
         End Function
 
     End Class

@@ -23,4 +23,24 @@ Public Class TextHelperTests
         Assert.Equal(10 + 10 / 64, MAutoDim.evaluateCircleDia("10-10/64"))
     End Sub
 
+    <Fact>
+    Public Sub EvaluateToDoubleTReadsFractionsAndThrowsOnOtherText()
+        Assert.Equal(1.25, CommonFunctions.EvaluateToDoubleT("1-1/4"))
+        Assert.Equal(0.375, CommonFunctions.EvaluateToDoubleT("3/8"))
+        Assert.Equal(0.0, CommonFunctions.EvaluateToDoubleT(""))
+        Assert.ThrowsAny(Of Exception)(Function() CommonFunctions.EvaluateToDoubleT("abc"))
+    End Sub
+
+    <Fact>
+    Public Sub GetRoundedOffDiaRoundsNumbersAndKeepsFractions()
+        Assert.Equal("1.23457", CommonFunctions.GetRoundedOffDia("1.2345678"))
+        Assert.Equal("1/2", CommonFunctions.GetRoundedOffDia("1/2"))
+    End Sub
+
+    <Fact>
+    Public Sub LCaseNLowersAndGivesEmptyForBlank()
+        Assert.Equal("port-a", CommonFunctions.LCaseN("PORT-A"))
+        Assert.Equal("", CommonFunctions.LCaseN("  "))
+    End Sub
+
 End Class
