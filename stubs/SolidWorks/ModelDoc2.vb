@@ -6,6 +6,7 @@
 Namespace SolidWorks.Interop.sldworks
 
     Public Class ModelDoc2
+        Inherits UserPreferences
 
         Friend ReadOnly App As SldWorks
         Private ReadOnly docType As swDocumentTypes_e
@@ -17,8 +18,6 @@ Namespace SolidWorks.Interop.sldworks
         Friend ReadOnly Selection As New List(Of SelItem)
         Friend OpenOrdinate As OrdinateSet
         Friend LastFeatureId As Integer
-        Private ReadOnly toggles As New Dictionary(Of Integer, Boolean)
-        Private ReadOnly integers As New Dictionary(Of Integer, Integer)
         Private ReadOnly layers As New LayerMgr()
         Private ReadOnly ext As ModelDocExtension
         Private ReadOnly graphicsView As ModelView
@@ -114,28 +113,6 @@ Namespace SolidWorks.Interop.sldworks
                 Return graphicsView
             End Get
         End Property
-
-        Public Function GetUserPreferenceToggle(ByVal userPreferenceToggle As Integer) As Boolean
-            Dim v As Boolean
-            toggles.TryGetValue(userPreferenceToggle, v)
-            Return v
-        End Function
-
-        Public Function SetUserPreferenceToggle(ByVal userPreferenceToggle As Integer, ByVal onFlag As Boolean) As Boolean
-            toggles(userPreferenceToggle) = onFlag
-            Return True
-        End Function
-
-        Public Function GetUserPreferenceIntegerValue(ByVal userPreferenceValue As Integer) As Integer
-            Dim v As Integer
-            integers.TryGetValue(userPreferenceValue, v)
-            Return v
-        End Function
-
-        Public Function SetUserPreferenceIntegerValue(ByVal userPreferenceValue As Integer, ByVal value As Integer) As Boolean
-            integers(userPreferenceValue) = value
-            Return True
-        End Function
 
         Public Function GetLayerManager() As LayerMgr
             Return layers

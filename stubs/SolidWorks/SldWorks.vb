@@ -5,11 +5,10 @@
 Namespace SolidWorks.Interop.sldworks
 
     Public Class SldWorks
+        Inherits UserPreferences
 
         Private ReadOnly frameWindow As New Frame()
         Private ReadOnly mathUtil As New MathUtility()
-        Private ReadOnly toggles As New Dictionary(Of Integer, Boolean)
-        Private ReadOnly integers As New Dictionary(Of Integer, Integer)
         Private ReadOnly filters As New List(Of Integer)
         Private applyFilter As Boolean
         Private activeDocument As ModelDoc2
@@ -35,28 +34,6 @@ Namespace SolidWorks.Interop.sldworks
 
         Public Function GetMathUtility() As MathUtility
             Return mathUtil
-        End Function
-
-        Public Function GetUserPreferenceToggle(ByVal userPreferenceToggle As Integer) As Boolean
-            Dim v As Boolean
-            toggles.TryGetValue(userPreferenceToggle, v)
-            Return v
-        End Function
-
-        Public Function SetUserPreferenceToggle(ByVal userPreferenceToggle As Integer, ByVal onFlag As Boolean) As Boolean
-            toggles(userPreferenceToggle) = onFlag
-            Return True
-        End Function
-
-        Public Function GetUserPreferenceIntegerValue(ByVal userPreferenceValue As Integer) As Integer
-            Dim v As Integer
-            integers.TryGetValue(userPreferenceValue, v)
-            Return v
-        End Function
-
-        Public Function SetUserPreferenceIntegerValue(ByVal userPreferenceValue As Integer, ByVal value As Integer) As Boolean
-            integers(userPreferenceValue) = value
-            Return True
         End Function
 
         ' A snapshot (Integer array) of the selection types whose filter is on.
