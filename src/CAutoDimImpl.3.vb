@@ -848,10 +848,10 @@ Partial Public Class CAutoDimImpl
                 LocY = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
 
 
-                ' Right: the text line is DIMSHIFTVALUE less than the origin's view X when
+                ' Left: the text line is DIMSHIFTVALUE less than the origin's view X when
                 ' XDir is positive, else less than the far point's, and each group is picked
                 ' at its highest X, maxOrd.
-                If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Right Then
+                If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
                     If XDir > 0 Then
                         LocX = oOriginInView.ArrayData(0) - MAutoDim.DIMSHIFTVALUE
 
@@ -895,8 +895,8 @@ Partial Public Class CAutoDimImpl
                     End If
 
 
-                ElseIf DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
-                    ' Left mirrors Right: the text line is DIMSHIFTVALUE past the far point
+                ElseIf DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Right Then
+                    ' Right mirrors Left: the text line is DIMSHIFTVALUE past the far point
                     ' when XDir is positive, else past the origin, and groups are picked at
                     ' minOrd.
                     If XDir > 0 Then
@@ -1069,7 +1069,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             BlockLengthDimensioned = True
                             If firstTime Then
-                                If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Right Then
+                                If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - MAutoDim.DIMSHIFTVALUE
                                     Else
@@ -1221,7 +1221,7 @@ Partial Public Class CAutoDimImpl
                         DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                         BlockLengthDimensioned = True
                         If firstTime Then
-                            If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Right Then
+                            If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir > 0 Then
                                     LocX = oOriginInView.ArrayData(0) - MAutoDim.DIMSHIFTVALUE
                                 Else
@@ -1269,7 +1269,7 @@ Partial Public Class CAutoDimImpl
                         DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                         BlockHeightDimensioned = True
                         If firstTime Then
-                            If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Right Then
+                            If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir > 0 Then
                                     LocX = oOriginInView.ArrayData(0) - MAutoDim.DIMSHIFTVALUE
                                 Else

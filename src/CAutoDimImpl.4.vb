@@ -775,8 +775,8 @@ Partial Public Class CAutoDimImpl
                     'For Cavity on same ord coordinate only one dimension is to be created.
 
                     'Check for Both condition
-                    If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
-                        ' Up places the chain DIMSHIFTVALUE before origin X when XDir is positive,
+                    If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
+                        ' Down places the chain DIMSHIFTVALUE before origin X when XDir is positive,
                         ' and before the next point's X otherwise. Each group is picked at maxOrd.
                         If XDir > 0 Then
                             LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
@@ -809,7 +809,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
+                    ElseIf DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
                         If XDir > 0 Then
 
                             LocX = oNextPtInView.ArrayData(0) + DIMSHIFTVALUE
@@ -966,7 +966,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1016,7 +1016,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1103,7 +1103,7 @@ Partial Public Class CAutoDimImpl
                 End If
 
                 ' As in the X pass, these block steps need no started chain, and because
-                ' FaceBottom_Ydim is Both here, they use the Down placement.
+                ' FaceBottom_Ydim is Both here, they use the Up placement.
                 If strFaceTOPutBlockLength = sDrgViewName And Not BlockLengthDimensioned Then
 
                     ' makes a block line as perpendicular to x-direction of that view and find dimension point.
@@ -1132,7 +1132,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1183,7 +1183,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else

@@ -122,7 +122,7 @@ Partial Public Class CAutoDimImpl
             ' block.
             oFeature = PartDocumentObj.FirstFeature
 
-            Do Until oFeature.GetTypeName = "SolidBodyFolder" Or oFeature Is Nothing
+            Do Until oFeature Is Nothing OrElse oFeature.GetTypeName = "SolidBodyFolder"
                 oFeature = oFeature.GetNextFeature
             Loop
 

@@ -18,10 +18,10 @@ Namespace VESTDrawingGenerator965.CommonEnumsAndFunctions
     End Enum
 
     ''' <summary>Y-dimension text side: Left = 1, Right = 2, BothSides = 0. Names shared by two faces keep one
-    ''' value (UP/DOWN: face A's order; Left/Right: the form's), so faces B and C see Left/Right swapped.</summary>
+    ''' value (UP/DOWN: face A's order, which face C's branches follow; Left/Right: the form's).</summary>
     Public Enum HorizontalDimPositionEnum
-        BothSides = 0 : Left = 1 : Right = 2                             ' form, face B (Right, Left, Center)
-        OPPOSE = 0 : DOWN = 1 : UP = 2                                   ' face A; face C (Up, Down, Both)
+        BothSides = 0 : Left = 1 : Right = 2                             ' form, face B (Left, Right, Center)
+        OPPOSE = 0 : DOWN = 1 : UP = 2                                   ' face A; face C (Down, Up, Both)
         Center = 0 : Both = 0
         MicroHoles = 0 : OutsideView = 1 : InsideView = 2                ' face D
         rightMostTopDim = 0 : leftMostBottomDim = 1 : leftMostTopDim = 2 ' face E
