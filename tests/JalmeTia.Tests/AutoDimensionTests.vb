@@ -1,7 +1,3 @@
-Imports SolidWorks.Interop.sldworks
-Imports SolidWorks.Interop.swconst
-Imports VESTDrawingGenerator965.CommonEnumsAndFunctions
-
 ' Job 2: cavity dimensions by CAutoDimImpl (driven directly, as another add-in would) and its error paths
 ' (the no-view and no-body messages show only with the dialog, so those go through FAutoDimension).
 <Collection("UI")>

@@ -1,7 +1,3 @@
-Imports SolidWorks.Interop.sldworks
-Imports SolidWorks.Interop.swconst
-Imports VESTReadCavityData965.Extensions.classes
-
 ' Test helper: a part-only model file written from feature elements (attributes in single quotes) and
 ' opened in a fresh stand-in application; the part is the active document.
 Friend Module PartModel

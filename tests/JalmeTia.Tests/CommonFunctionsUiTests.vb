@@ -1,7 +1,3 @@
-Imports System.Windows.Forms
-Imports SolidWorks.Interop.sldworks
-Imports SolidWorks.Interop.swconst
-
 ' Jobs 6 to 9: CommonFunctions called by another add-in for selection filters, edge highlighting, dialog
 ' position and key filters, against the CAD stand-in.
 <Collection("UI")>

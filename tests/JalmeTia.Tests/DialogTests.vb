@@ -1,7 +1,3 @@
-Imports System.Windows.Forms
-Imports SolidWorks.Interop.sldworks
-Imports VESTDrawingGenerator965
-
 ' Jobs 1, 3, 4 and 5: the Auto Dimensioning dialog as the CAD system opens it
 ' (FAutoDimension.GetInstance(app, drawing, code), then ShowForm()), behind the trial check.
 <Collection("UI")>

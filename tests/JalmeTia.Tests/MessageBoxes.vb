@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 ' Test helper: closes the message boxes that the add-in shows while an action runs, so that no test
 ' waits on one, and keeps their texts.
 Friend Module MessageBoxes

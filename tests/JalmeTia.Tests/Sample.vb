@@ -1,5 +1,3 @@
-Imports SolidWorks.Interop.sldworks
-
 ' Test helper: opens the sample model of example/ in a fresh stand-in application, and gives each
 ' test that saves drawing settings a settings folder of its own.
 Friend Module Sample
