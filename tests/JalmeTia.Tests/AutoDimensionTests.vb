@@ -100,6 +100,21 @@ Public Class AutoDimensionTests
     End Sub
 
     <Fact>
+    Public Sub CreateDimensionsInTheDialogDimensionsTheCavitiesAsOneUndoStep()
+        Sample.FreshSettings()
+        Dim app As SldWorks = Nothing
+        Dim drawing As DrawingDoc = Sample.Open(app)
+        Dim dialog As FAutoDimension = FAutoDimension.GetInstance(app, drawing, "1000")
+        Assert.Empty(MessageBoxes.Answering(Sub()
+                                                dialog.ShowForm()
+                                                dialog.CmdStartAutoDimensioning.PerformClick()
+                                            End Sub))
+        Assert.False(dialog.Visible)
+        Assert.Equal({"Auto Dimension"}, drawing.UndoSteps)
+        Assert.Equal("30", Values(FirstView(drawing), "horizontal"))
+    End Sub
+
+    <Fact>
     Public Sub FaceSettingsChooseTheTextSideAndDimensionAllCavitiesAddsTheUnflagged()
         For Each choice In {Tuple.Create(VerticalDimPositionEnum.Top, HorizontalDimPositionEnum.Left, "above", "left"),
                             Tuple.Create(VerticalDimPositionEnum.Bottom, HorizontalDimPositionEnum.Right, "below", "right"),
