@@ -41,7 +41,7 @@ Namespace SolidWorks.Interop.sldworks
         Public Function CreateLayer(ByVal name As String, ByVal description As String, ByVal color As Integer, ByVal style As Integer, ByVal width As Integer, ByVal visible As Boolean) As Boolean
             Dim mgr As LayerMgr = GetLayerManager()
             If mgr.GetLayer(name) IsNot Nothing Then Return False
-            mgr.Layers.Add(New Layer(name, description, color, style, width, visible))
+            mgr.Layers.Add(New Layer(name))
             Return True
         End Function
 

@@ -355,17 +355,11 @@ Namespace SolidWorks.Interop.sldworks
     End Class
 
     Public Class Layer
-        Friend Sub New(ByVal name As String, ByVal description As String, ByVal color As Integer, ByVal style As Integer, ByVal width As Integer, ByVal visible As Boolean)
-            Me.Name = name : Me.Description = description : Me.Color = color
-            Me.Style = style : Me.Width = width : Me.Visible = visible
+        Friend Sub New(ByVal name As String)
+            Me.Name = name
         End Sub
 
-        Public Property Name As String
-        Public Property Description As String
-        Public Property Color As Integer
-        Public Property Style As Integer
-        Public Property Width As Integer
-        Public Property Visible As Boolean
+        Public ReadOnly Property Name As String
     End Class
 
     ' One selected thing: its kind, identity (Key), view, the picked position on the sheet (metres) and in the
