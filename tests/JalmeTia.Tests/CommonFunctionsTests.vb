@@ -399,11 +399,8 @@ Public Class CommonFunctionsTests
 
     <Fact>
     Public Sub Job19_WriteToLogAppendsALine()
-        ' Under Mono 6.8 with MONO_IOMAP=all the backslashes of C:\VEST\MChart.log become separators and the drive
-        ' stays: the log lands in <current folder>/C:/VEST/. That folder is the install's, so the test makes it.
-        Dim folder As String = IO.Path.Combine(Environment.CurrentDirectory, "C:", "VEST")
-        IO.Directory.CreateDirectory(folder)
-        Dim log As String = IO.Path.Combine(folder, "MChart.log")
+        ' Read back under the path WriteToLog writes; under Mono that is a file of that name in the current folder.
+        Dim log As String = "C:\VEST\MChart.log"
         Dim line As String = "JalmeTia test " & Guid.NewGuid().ToString("N")
         CommonFunctions.WriteToLog(line)
         CommonFunctions.WriteToLog(line & " again")
