@@ -13,16 +13,29 @@ Namespace VESTReadCavityData965.Extensions.classes
             app = swApp : doc = oDoc
         End Sub
 
-        ' Origin codes. ManifoldOrigin is a block corner code for GetOriginPtFromBlock ("1" = xmin, ymax, zmax);
-        ' each per-view code "1".."4" picks a corner of that view, and "1" is the view's lower-left corner in
-        ' every face view (the block extends right and up from it). They are the same for every part.
-        Public ReadOnly Property ManifoldOrigin As String = "1"
-        Public ReadOnly Property ManifoldOriginTopView As String = "1"
-        Public ReadOnly Property ManifoldOriginFrontView As String = "1"
-        Public ReadOnly Property ManifoldOriginBottomView As String = "1"
-        Public ReadOnly Property ManifoldOriginLeftView As String = "1"
-        Public ReadOnly Property ManifoldOriginRightView As String = "1"
-        Public ReadOnly Property ManifoldOriginRearView As String = "1"
+        ' Origin codes, a per-user layout setting: LayoutSettings.xml beside the drawing settings (root LayoutSettings,
+        ' one element per property). ManifoldOrigin is a block corner code for GetOriginPtFromBlock ("1" = xmin, ymax,
+        ' zmax); each per-view code "1".."4" picks a corner of that view, "1" being the view's lower-left corner in
+        ' every face view (the block extends right and up from it). A missing file or element gives "1".
+        Private ReadOnly layout As Xml.Linq.XElement = LoadLayout()
+        Public ReadOnly Property ManifoldOrigin As String = Code("ManifoldOrigin")
+        Public ReadOnly Property ManifoldOriginTopView As String = Code("ManifoldOriginTopView")
+        Public ReadOnly Property ManifoldOriginFrontView As String = Code("ManifoldOriginFrontView")
+        Public ReadOnly Property ManifoldOriginBottomView As String = Code("ManifoldOriginBottomView")
+        Public ReadOnly Property ManifoldOriginLeftView As String = Code("ManifoldOriginLeftView")
+        Public ReadOnly Property ManifoldOriginRightView As String = Code("ManifoldOriginRightView")
+        Public ReadOnly Property ManifoldOriginRearView As String = Code("ManifoldOriginRearView")
+
+        Private Shared Function LoadLayout() As Xml.Linq.XElement
+            Dim path As String = IO.Path.Combine(IO.Path.GetDirectoryName(VESTDrawingGenerator965.Settings.FilePath), "LayoutSettings.xml")
+            If Not IO.File.Exists(path) Then Return Nothing
+            Return Xml.Linq.XElement.Load(path)
+        End Function
+
+        Private Function Code(ByVal name As String) As String
+            Dim e As Xml.Linq.XElement = layout?.Element(name)
+            Return If(e Is Nothing, "1", Trim(e.Value))
+        End Function
 
         ''' <summary>The part (or assembly) the drawing's views reference: the first view that has one.</summary>
         Public Function GetAssociatedPartDocument(ByVal oDrawingDoc As ModelDoc2) As ModelDoc2

@@ -56,12 +56,13 @@ Public Class AutoDimensionTests
 
     Private Const FrontView As String = "<view name=""B"" orientation=""front"" scale=""0.5"" x=""150"" y=""150""/>"
 
-    ' A flagged port on face B centred at (x, y) on the front face.
-    Private Shared Function Cavity(ByVal name As String, ByVal version As String, ByVal x As Integer, ByVal y As Integer, Optional ByVal sketchSuppressed As Boolean = False) As String
+    ' A flagged port centred at (x, y, z) on the face (by default at (x, y) on the front face B).
+    Private Shared Function Cavity(ByVal name As String, ByVal version As String, ByVal x As Integer, ByVal y As Integer, Optional ByVal sketchSuppressed As Boolean = False,
+                                   Optional ByVal face As String = "B", Optional ByVal z As Integer = 60) As String
         Return "<feature type=""RevCut"" name=""" & name & """><feature type=""ProfileFeature"" name=""" & name & "-Sel"" suppressed=""" & LCase(CStr(sketchSuppressed)) & """>" &
-            "<point x=""" & x & """ y=""" & y & """ z=""60""/></feature><feature type=""Attribute"" name=""" & name & "-Data"">" &
+            "<point x=""" & x & """ y=""" & y & """ z=""" & z & """/></feature><feature type=""Attribute"" name=""" & name & "-Data"">" &
             "<parameter name=""CavityVersion"" value=""" & version & """/><parameter name=""CavityType"" value=""Port""/>" &
-            "<parameter name=""ComponentID"" value=""" & name & """/><parameter name=""FaceLocation"" value=""B""/>" &
+            "<parameter name=""ComponentID"" value=""" & name & """/><parameter name=""FaceLocation"" value=""" & face & """/>" &
             "<parameter name=""IsDimensionedFromThisCav"" value=""1""/></feature></feature>"
     End Function
 
@@ -97,6 +98,55 @@ Public Class AutoDimensionTests
         Assert.Equal(3, drawing.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions))
         Assert.False(drawing.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplaySketches))
         Assert.Equal(layerBefore, drawing.GetLayerManager().GetCurrentLayer())
+    End Sub
+
+    <Fact>
+    Public Sub LayoutSettingsChooseTheOriginCornerOfEachFaceView()
+        ' The per-user layout file: A and B from the upper-right corner ("3"), C and E from the lower-right ("2"), D and F
+        ' from the upper-left ("4"); block corner code "7".
+        Sample.FreshSettings("<LayoutSettings><ManifoldOrigin>7</ManifoldOrigin>" &
+            "<ManifoldOriginTopView>3</ManifoldOriginTopView><ManifoldOriginFrontView>3</ManifoldOriginFrontView>" &
+            "<ManifoldOriginBottomView>2</ManifoldOriginBottomView><ManifoldOriginLeftView>4</ManifoldOriginLeftView>" &
+            "<ManifoldOriginRightView>2</ManifoldOriginRightView><ManifoldOriginRearView>4</ManifoldOriginRearView></LayoutSettings>")
+        Try
+            ' One port a face, off centre: in view coordinates from the lower-left corner A (30, 40), B (20, 60), C (30, 40),
+            ' D (20, 50), E (45, 30), F (95, 15); views A, C 120 x 60, B, F 120 x 80, D, E 60 x 80.
+            Dim cavities As String = Cavity("A-P1", "2", 30, 80, face:="A", z:=20) & Cavity("B-P1", "2", 20, 60) & Cavity("C-P1", "2", 30, 0, face:="C", z:=40) &
+                Cavity("D-P1", "2", 0, 50, face:="D", z:=20) & Cavity("E-P1", "2", 120, 30, face:="E", z:=15) & Cavity("F-P1", "2", 25, 15, face:="F", z:=0)
+            Dim sheet As String = ""
+            For Each v In {"A top 150 230", "B front 150 150", "C bottom 150 100", "D left 100 150", "E right 260 150", "F back 350 150"}
+                sheet &= String.Format("<view name=""{0}"" orientation=""{1}"" scale=""0.5"" x=""{2}"" y=""{3}""/>", v.Split(" "c))
+            Next
+            Dim create = Function(settings As VESTDrawingGenerator965.SettingFields) As DrawingDoc
+                             Call New VESTDrawingGenerator965.Settings().SaveSettings(settings)
+                             Dim app As SldWorks = Nothing
+                             Dim drawing As DrawingDoc = OpenModel(app, True, cavities, sheet)
+                             Dim dialog As FAutoDimension = FAutoDimension.GetInstance(app, drawing, "1000")
+                             Assert.Empty(MessageBoxes.Answering(Sub()
+                                                                     dialog.ShowForm()
+                                                                     dialog.CmdStartAutoDimensioning.PerformClick()
+                                                                 End Sub))
+                             Return drawing
+                         End Function
+
+            ' Cavity centres from the chosen corners; the block length and height (B) and width (D) close their chains.
+            Dim expected As New Dictionary(Of String, String()) From {
+                {"A", {"90", "20"}}, {"B", {"100 120", "20 80"}}, {"C", {"90", "40"}},
+                {"D", {"20 60", "30"}}, {"E", {"15", "30"}}, {"F", {"95", "65"}}}
+            For Each v As View In Views(create(New VESTDrawingGenerator965.SettingFields))
+                Assert.Equal(expected(v.Name)(0) & " / " & expected(v.Name)(1), Values(v, "horizontal") & " / " & Values(v, "vertical"))
+            Next
+
+            ' From the default origin, each view's block sizes are written on its corner's side.
+            Dim sides As New Dictionary(Of String, String) From {
+                {"A", "above right"}, {"B", "above right"}, {"C", "below right"}, {"D", "above left"}, {"E", "below right"}, {"F", "above left"}}
+            For Each v As View In Views(create(New VESTDrawingGenerator965.SettingFields With {.DimensioningOption = DimensionTypeEnum.DimensionFromDefaultOrigin}))
+                Dim box As Double() = CType(v.GetOutline(), Double())
+                Assert.Equal(v.Name & " " & sides(v.Name), v.Name & " " & String.Join(" ", Dims(v).Select(Function(a) If(a.TextY > box(3), "above", If(a.TextY < box(1), "below", If(a.TextX > box(2), "right", "left")))).OrderBy(Function(t) t)))
+            Next
+        Finally
+            Sample.FreshSettings()    ' the other tests use the default corners
+        End Try
     End Sub
 
     <Fact>
