@@ -3,6 +3,11 @@
 <Collection("UI")>
 Public Class AutoDimensionTests
 
+    ' Each test starts from the default settings and origin corners, whatever the user has saved.
+    Public Sub New()
+        Sample.FreshSettings()
+    End Sub
+
     ' Runs AutoDimension on the drawing with the settings; returns the message boxes it showed.
     Private Shared Function Run(ByVal app As SldWorks, ByVal drawing As DrawingDoc, ByVal settings As VESTDrawingGenerator965.SettingFields) As List(Of String)
         Dim part As ModelDoc2 = FirstView(drawing)?.ReferencedDocument
@@ -151,7 +156,6 @@ Public Class AutoDimensionTests
 
     <Fact>
     Public Sub CreateDimensionsInTheDialogDimensionsTheCavitiesAsOneUndoStep()
-        Sample.FreshSettings()
         Dim app As SldWorks = Nothing
         Dim drawing As DrawingDoc = Sample.Open(app)
         Dim dialog As FAutoDimension = FAutoDimension.GetInstance(app, drawing, "1000")
@@ -221,7 +225,6 @@ Public Class AutoDimensionTests
 
     <Fact>
     Public Sub NoViewAndNoSolidBodyEndTheRunWithTheirMessagesInTheDialog()
-        Sample.FreshSettings()
         For Each c In {Tuple.Create(True, "", "No view exists on this sheet."),
                        Tuple.Create(False, FrontView, "No solid body exists in the part.")}
             Dim app As SldWorks = Nothing
