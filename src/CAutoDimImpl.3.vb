@@ -1240,6 +1240,7 @@ Partial Public Class CAutoDimImpl
                                 If oModelDocExtension.AddOrdinateDimension(2, LocX, oOtherEdge.ArrayData(1), 0) = 0 Then
                                 End If
                             End If
+                            firstTime = False
                         End If
 
                     End If

@@ -1097,6 +1097,7 @@ Partial Public Class CAutoDimImpl
                                 If oModelDocExtension.AddOrdinateDimension(2, oNextPtInView.ArrayData(0) - DIMSHIFTVALUE, LocY, 0) = 0 Then
                                 End If
                             End If
+                            firstTime = False
                         End If
                     Next
 

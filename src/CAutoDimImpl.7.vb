@@ -961,7 +961,7 @@ Partial Public Class CAutoDimImpl
                                         End If
                                         If firstTime = True Then
 
-                                            LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
+                                            LocY = oOriginInView.ArrayData(1) + 0.0127
 
                                             If oModelDocExtension.AddOrdinateDimension(2, LocX, LocY, 0) = 0 Then
                                                 '.7  

@@ -76,7 +76,8 @@ Partial Public Class CAutoDimImpl
 
             oModelDocExtension = DrawingDocumentObj.Extension
             ' The current dimension arrow style is saved and arrowheads are switched off for every
-            ' dimension this run adds; the saved style is put back near the end of this block.
+            ' dimension this run adds; the saved style is put back near the end of this block, or
+            ' before an early exit.
             CurrentArrowStyle = DrawingDocumentObj.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions)
             bret = DrawingDocumentObj.SetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions, swArrowStyle_e.swNO_ARROWHEAD)
 
@@ -99,6 +100,7 @@ Partial Public Class CAutoDimImpl
                     oAutoDimensionFormObj.Refresh()
                     MsgBox(resManager.GetString("NoViewExistsOnThisSheet"), MsgBoxStyle.Information, "Auto Dimensioning")
                 End If
+                bret = DrawingDocumentObj.SetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions, CurrentArrowStyle)
                 Exit Sub
             End If
 
@@ -109,13 +111,11 @@ Partial Public Class CAutoDimImpl
 
 
             ' Keeps only the file name without folder and extension, e.g. a path ending in
-            ' "\Block.SLDPRT" gives "Block"; this name is part of every sketch selection string
-            ' built later.
+            ' "\Block.SLDPRT" gives "Block" and "\Block.R2.SLDPRT" gives "Block.R2"; this name is
+            ' part of every sketch selection string built later.
             vNameArr = Split(PartDocumentObj.GetPathName, "\")
             strPartName = vNameArr(UBound(vNameArr))
-            ' assume part name can contain "." only once while file name extension
-            vNameArr = Split(strPartName, ".")
-            strPartName = vNameArr(0)
+            strPartName = IO.Path.GetFileNameWithoutExtension(strPartName)
 
 
             ' Walks the feature tree to the solid body folder, whose bodies make up the manifold
@@ -184,6 +184,8 @@ Partial Public Class CAutoDimImpl
                     oAutoDimensionFormObj.LabelStatus2.Text = " "
                     oAutoDimensionFormObj.Refresh()
                 End If
+                bret = DrawingDocumentObj.SetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions, CurrentArrowStyle)
+                DrawingDocumentObj.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplaySketches, bDisplSketch)
                 Exit Sub
             End If
 
@@ -247,6 +249,8 @@ Partial Public Class CAutoDimImpl
                             'Check For Old Version Cavity
                             If CDbl(oCavityData.CavityVersion) < 2 Then
                                 MsgBox(resManager.GetString("OldVersionCavity") & vbCrLf & resManager.GetString("UpdateTheCavitiesBeforeRunningThisCommand"), vbCritical, "MDTools 965")
+                                bret = DrawingDocumentObj.SetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions, CurrentArrowStyle)
+                                DrawingDocumentObj.SetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplaySketches, bDisplSketch)
                                 Exit Sub
                             End If
 

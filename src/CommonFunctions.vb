@@ -551,9 +551,9 @@ Public Module CommonFunctions
             If KeyAsciCode = 45 And AllowNegative Then
                 If oTxtBox.SelectionStart <> 0 Then KeyAsciCode = 0
             Else
-                ' Code 101 is rejected outright because exponent text such as "1e1" passes
-                ' IsNumeric.
-                If Not IsNumeric(CStr(oTxtBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 45 Then
+                ' Codes 101 and 69 (e, E) are rejected outright because exponent text such as "1e1"
+                ' passes IsNumeric.
+                If Not IsNumeric(CStr(oTxtBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45 Then
                     KeyAsciCode = 0
                 End If
             End If
@@ -583,7 +583,7 @@ Public Module CommonFunctions
             If KeyAsciCode = 45 And AllowNegative Then
                 If oTxtBox.SelectionStart <> 0 Then KeyAsciCode = 0
             Else
-                If (Not IsNumeric(CStr(oTxtBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 45) And KeyAsciCode <> 46 Then
+                If (Not IsNumeric(CStr(oTxtBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45) And KeyAsciCode <> 46 Then
                     KeyAsciCode = 0
                 End If
 
@@ -611,7 +611,7 @@ Public Module CommonFunctions
             If KeyAsciCode = 45 And AllowNegative Then
                 If ComboBox.SelectionStart <> 0 Then KeyAsciCode = 0
             Else
-                If Not IsNumeric(CStr(ComboBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 45 Then
+                If Not IsNumeric(CStr(ComboBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45 Then
                     KeyAsciCode = 0
                 End If
             End If
@@ -1932,7 +1932,7 @@ Public Module CommonFunctions
                     ParamStr = swAttr.GetParameter(ATTBName)
                     If ParamStr Is Nothing Then
                         ReturnValue = swAttr.Delete(True)
-                        ReturnValue = swAttrDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, 1, 0, 0)
+                        ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
 
                         ReturnValue = swAttrDef.Register
                         swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
@@ -2189,7 +2189,8 @@ Public Module CommonFunctions
 
     ''' <summary>
     ''' Writes one named value on the part-level virtual attribute. It first creates the attribute
-    ''' feature when the part has none; an existing feature is written directly.
+    ''' feature when the part has none; an existing feature is written directly, or made again when
+    ''' it lacks the parameter.
     ''' </summary>
     Sub SetVirtualPartAttribute(ByVal SwApp As SldWorks, ByVal oModel As ModelDoc2, ByVal ATTBName As String, ByVal ATTBVaule As String)
         Dim ParamStr As Parameter
@@ -2214,7 +2215,7 @@ Public Module CommonFunctions
                 ParamStr = swAttr.GetParameter(ATTBName)
                 If ParamStr Is Nothing Then
                     ReturnValue = swAttr.Delete(True)
-                    ReturnValue = swAttrDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, 1, 0, 0)
+                    ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
                     ReturnValue = swAttrDef.Register
                     swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
 
@@ -2225,6 +2226,28 @@ Public Module CommonFunctions
         Else
             swAttr = swFeat.GetSpecificFeature2
             ParamStr = swAttr.GetParameter(ATTBName)
+            If ParamStr Is Nothing Then
+                ' An older feature without this parameter is made again with it, and the part-level
+                ' values it held are written back.
+                Dim PartParamNames() As String = {ATTB_VESTVIRTUALCAVITIES, ATTB_VESTVIRTUALENVELOPES, ATTB_VESTVIRTUALSLOTS, ATTB_VESTVIRTUALUNDERCUTS, ATTB_VESTVIRTUALORING, ATTB_VESTDESIGNMODE}
+                Dim OldValues As New Collection
+                swAttrDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
+                For Each PartParamName As String In PartParamNames
+                    ParamStr = swAttr.GetParameter(PartParamName)
+                    If Not ParamStr Is Nothing Then
+                        OldValues.Add(ParamStr.GetStringValue, PartParamName)
+                        ReturnValue = swAttrDef.AddParameter(PartParamName, 1, 0, 0)
+                    End If
+                Next
+                ReturnValue = swAttr.Delete(True)
+                ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
+                ReturnValue = swAttrDef.Register
+                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                For Each PartParamName As String In PartParamNames
+                    If OldValues.Contains(PartParamName) Then ReturnValue = swAttr.GetParameter(PartParamName).SetStringValue2(OldValues(PartParamName), 1, "")
+                Next
+                ParamStr = swAttr.GetParameter(ATTBName)
+            End If
         End If
         ReturnValue = ParamStr.SetStringValue2(ATTBVaule, 1, "")
         swFeat = Nothing
@@ -2477,7 +2500,7 @@ Public Module CommonFunctions
                                 Str = Str & StrArray(i).Replace("STEP0", OriSTRDim)
                             End If
                         Else
-                            Str = StrArray(i)
+                            Str = Str & StrArray(i)
                         End If
                     Next
 
@@ -2666,7 +2689,7 @@ Public Module CommonFunctions
         Dim oParentCavityData As VESTReadCavityData965.Extensions.classes.CavityData
         Dim oLayout As New VESTReadCavityData965.Extensions.classes.LayoutVariables(oApp, oPartDoc)
         oParentCavityData = oLayout.GetCavityDataWithGUID(oApp, oPartDoc, oParentCavityID)
-        If oParentCavityData.PrepareCavityForRead Then
+        If Not oParentCavityData Is Nothing AndAlso oParentCavityData.PrepareCavityForRead Then
             GetCavity = oParentCavityData
         End If
         oParentCavityData = Nothing
@@ -2755,7 +2778,7 @@ Public Module CommonFunctions
                         Str = Str & StrArray(i).Replace("STEP0", OriSTRDim)
                     End If
                 Else
-                    Str = StrArray(i)
+                    Str = Str & StrArray(i)
                 End If
             Next
 
@@ -2817,6 +2840,7 @@ Public Module CommonFunctions
             GetUnderOffset = CDbl(UCData.Free5)
             Exit Function
         End If
+        If attr Is Nothing Then Exit Function
         CenterOfssetParam = attr.GetParameter("Centeroffset")
         CenterOfssetParamName = Trim(CenterOfssetParam.GetStringValue)
         If CenterOfssetParamName <> "" Then

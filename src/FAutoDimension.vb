@@ -14,9 +14,9 @@ Imports VESTReadCavityData965.Extensions.classes
 ''' allows the operation. It then finds the part behind the drawing, reads its length unit, and
 ''' refuses virtual cavity designs by leaving isInitialised False, so Load closes the form at once.
 ''' Load reads the saved settings into objSettings and copies them onto the controls. The Create
-''' Dimensions button reads the settings again, checks the minimum text offset, and wraps the work
-''' in one undo object with some preferences switched off. Depending on DimensioningOption, the work
-''' is then handed to CreateViews.DimensionBlock or to CAutoDimImpl.
+''' Dimensions button saves the controls, reads the settings again, checks the minimum text
+''' offset, and wraps the work in one undo object with some preferences switched off. Depending
+''' on DimensioningOption, the work is then handed to CreateViews.DimensionBlock or to CAutoDimImpl.
 ''' </summary>
 Public Class FAutoDimension
 
@@ -48,8 +48,8 @@ Public Class FAutoDimension
     Private Shared myInstance As FAutoDimension
     Private FAccessCode As String
     ''' <summary>
-    ''' Loaded in Load and again in the create handler; ApplySettings reads it, SaveSettings writes
-    ''' it, and it stays Nothing if GetSettings throws on the first load.
+    ''' Loaded in Load and again in the create and options handlers; ApplySettings reads it,
+    ''' SaveSettings writes it, and it stays Nothing if GetSettings throws on the first load.
     ''' </summary>
     Private objSettings As WELRITODrawingGenerator965.SettingFields
     ''' <summary>
@@ -117,7 +117,9 @@ Public Class FAutoDimension
                     End If
 
                     'warning for Virtual Cavity
-                    If LayoutVariables.IsVirtualMode(SWAppObj, oPartDoc, False) Then
+                    If oPartDoc Is Nothing Then
+                        ' No part behind the drawing: the flag stays False and Load closes the form.
+                    ElseIf LayoutVariables.IsVirtualMode(SWAppObj, oPartDoc, False) Then
                         ' Virtual cavity designs are refused with a message, and the flag is
                         ' cleared so that Load closes the dialog.
                         MsgBox(resManager.GetString("ThisCommandDoesNotSupportVirtualCavityDesign"), MsgBoxStyle.Information, "MDTools 965")
@@ -457,9 +459,14 @@ Public Class FAutoDimension
                 objSettings.FaceBack_Ydim = WELRITODrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Right
             End If
             Try
-                ' The text is converted implicitly; non-numeric text throws, is ignored here, and
-                ' the earlier DimTextOffset value is kept.
-                objSettings.DimTextOffset = Me.TextOffSet.Text
+                ' The text is converted implicitly into the field of the part's unit, as
+                ' FAutoDimension_Activated shows it; non-numeric text throws, is ignored here, and
+                ' the earlier value is kept.
+                If LengthUnit = swLengthUnit_e.swMM Then
+                    objSettings.DimTextOffsetMM = Me.TextOffSet.Text
+                Else
+                    objSettings.DimTextOffset = Me.TextOffSet.Text
+                End If
             Catch myexception As Exception
             End Try
 
@@ -486,8 +493,9 @@ Public Class FAutoDimension
 
         'Get saved settings and apply for stared auto dimensioning
         Try
-            ' Settings are read again here so that changes saved from the options dialog opened by
-            ' btnConfigOptions take effect without reopening this form.
+            ' The choices on the form are saved first, then the settings are read back, so that
+            ' the run and the next dialog use what the user chose here.
+            SaveSettings()
             Dim objSettingData As New WELRITODrawingGenerator965.Settings()
             objSettings = objSettingData.GetSettings()
             objSettingData = Nothing
@@ -615,8 +623,8 @@ Public Class FAutoDimension
 
                 Dim objAutoDim As CAutoDimImpl
                 objAutoDim = New CAutoDimImpl(SWAppObj, oDrawingDoc, oPartDoc, LengthUnit, Me)
-                ' The engine works from the freshly read settings object, not from the current
-                ' radio button states.
+                ' The engine works from the freshly read settings object, which holds the radio
+                ' button states saved above.
                 objAutoDim.DrawingSetting = objSettings
                 objAutoDim.AutoDimension()
                 objAutoDim = Nothing
@@ -653,9 +661,9 @@ Public Class FAutoDimension
     End Sub
 
     ''' <summary>
-    ''' Not wired to an event; it is called from Load and from the create handler. It fills the
-    ''' offset box with the unit's field and then applies the face options, so objSettings must be
-    ''' loaded first.
+    ''' Not wired to an event; it is called from Load, the create handler and the options button.
+    ''' It fills the offset box with the unit's field and then applies the face options, so
+    ''' objSettings must be loaded first.
     ''' </summary>
     Private Sub FAutoDimension_Activated()
 
@@ -706,15 +714,18 @@ Public Class FAutoDimension
     End Sub
 
     ''' <summary>
-    ''' Opens the drawing options dialog at the cavity inspection page, owned by this form; the
-    ''' settings it saves are read again when Create Dimensions is clicked.
+    ''' Opens the drawing options dialog at the cavity inspection page, owned by this form. The
+    ''' choices on the form are saved before it opens, and what it saves is shown on the form after.
     ''' </summary>
     Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigOptions.Click
 
         CommonFunctions.SetForegroundWindow(SWAppObj.Frame.GetHwnd)
+        SaveSettings()
         Dim dlgGen As New WELRITODrawingGenerator965.DrawingGenerator(SWAppObj)
         dlgGen.MDToolsDrawingSettings(oPartDoc, WELRITODrawingGenerator965.DrawingGenerator.DefaultPage.pgCavityInspection, Me, "")
         dlgGen = Nothing
+        objSettings = New WELRITODrawingGenerator965.Settings().GetSettings()
+        FAutoDimension_Activated()
 
     End Sub
 

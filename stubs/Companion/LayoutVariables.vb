@@ -37,15 +37,15 @@ Namespace VESTReadCavityData965.Extensions.classes
             Return If(e Is Nothing, "1", Trim(e.Value))
         End Function
 
-        ''' <summary>The part (or assembly) the drawing's views reference: the first view that has one.</summary>
+        ''' <summary>The part (or assembly) the drawing's views reference: the first view on any sheet that has one.</summary>
         Public Function GetAssociatedPartDocument(ByVal oDrawingDoc As ModelDoc2) As ModelDoc2
             If oDrawingDoc Is Nothing Then Return Nothing
             Dim drw As DrawingDoc = oDrawingDoc
-            Dim v As SolidWorks.Interop.sldworks.View = drw.GetFirstView
-            Do While v IsNot Nothing
-                If v.ReferencedDocument IsNot Nothing Then Return v.ReferencedDocument
-                v = v.GetNextView
-            Loop
+            For Each sheetViews As Object() In CType(drw.GetViews, Object())
+                For Each v As SolidWorks.Interop.sldworks.View In sheetViews
+                    If v.ReferencedDocument IsNot Nothing Then Return v.ReferencedDocument
+                Next
+            Next
             Return Nothing
         End Function
 

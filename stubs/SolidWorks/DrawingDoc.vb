@@ -14,6 +14,8 @@ Namespace SolidWorks.Interop.sldworks
         Friend CurrentSheet As Sheet
         Friend ReadOnly Views As New List(Of View)
         Friend SheetView As View
+        ' The views of the sheets that are not current, each sheet's sheet view first.
+        Friend ReadOnly OtherSheets As New List(Of Object())
 
         Friend Sub New(ByVal app As SldWorks)
             MyBase.New(app, swDocumentTypes_e.swDocDRAWING)
@@ -29,6 +31,13 @@ Namespace SolidWorks.Interop.sldworks
         ' The sheet itself, as a view; its GetNextView is the first drawing view.
         Public Function GetFirstView() As Object
             Return SheetView
+        End Function
+
+        ' Every sheet's views, the current sheet first; each list begins with the sheet's own view.
+        Public Function GetViews() As Object
+            Dim sheets As New List(Of Object) From {New Object() {SheetView}.Concat(Views).ToArray()}
+            sheets.AddRange(OtherSheets)
+            Return sheets.ToArray()
         End Function
 
         Public Overrides Function ActivateView(ByVal viewName As String) As Boolean

@@ -6,6 +6,7 @@
 '       <body box="xmin ymin zmin xmax ymax zmax"/> (SolidBodyFolder)   <parameter name value/> (Attribute)
 '       <face normal edges/>   <point x y z/> and <dimension name value/> (ProfileFeature)   <feature .../>
 '     <drawing path> <sheet name [width height]> <view name orientation|rotation scale x y/> </sheet> </drawing>
+'     (the first sheet is the current one; the views of later sheets only tell the part behind the drawing)
 '   </model>
 
 Namespace SolidWorks.Interop.sldworks
@@ -43,6 +44,13 @@ Namespace SolidWorks.Interop.sldworks
                 End If
                 drawing.Views.Add(New View(drawing, Text(v, "name", ""), drawing.Views.Count + 1, part, rotation,
                                            Number(v, "scale", 1), Number(v, "x", 0) / 1000, Number(v, "y", 0) / 1000))
+            Next
+            For Each other As XElement In drawingEl.Elements("sheet").Skip(1)
+                Dim sheetViews As New List(Of Object) From {New View(drawing, Text(other, "name", ""), 0, Nothing, Orientations("front"), 1, 0, 0)}
+                For Each v As XElement In other.Elements("view")
+                    sheetViews.Add(New View(drawing, Text(v, "name", ""), 0, part, Orientations("front"), 1, 0, 0))
+                Next
+                drawing.OtherSheets.Add(sheetViews.ToArray())
             Next
             app.SetActiveDoc(drawing)
             Return drawing

@@ -215,17 +215,32 @@ Public Class AutoDimensionTests
     End Sub
 
     <Fact>
+    Public Sub FarSideCentresOnBothSidesMakeOneChain()
+        ' Face C (bottom, view Y is z): three centres in the far half of the block, each its own group.
+        Dim app As SldWorks = Nothing
+        Dim drawing As DrawingDoc = OpenModel(app, True, Cavity("C-P1", "2", 30, 0, face:="C", z:=40) & Cavity("C-P2", "2", 60, 0, face:="C", z:=45) &
+            Cavity("C-P3", "2", 90, 0, face:="C", z:=50), "<view name=""C"" orientation=""bottom"" scale=""0.5"" x=""150"" y=""100""/>")
+        Run(app, drawing, New VESTDrawingGenerator965.SettingFields)
+        Assert.Equal("40 45 50 60", Values(FirstView(drawing), "vertical"))
+    End Sub
+
+    <Fact>
     Public Sub AnOldVersionCavityStopsTheRunWithItsMessage()
         Dim app As SldWorks = Nothing
         Dim drawing As DrawingDoc = OpenModel(app, True, Cavity("B-P1", "1", 20, 60), FrontView)
+        drawing.SetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions, 3)
         Assert.Equal({"MDTools 965: Old version cavity." & vbCrLf & "Update the cavities before running this command."},
                      Run(app, drawing, New VESTDrawingGenerator965.SettingFields))
         Assert.Equal(0, FirstView(drawing).GetAnnotationCount())
+        ' Arrow style and sketch display are put back.
+        Assert.Equal(3, drawing.GetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions))
+        Assert.False(drawing.GetUserPreferenceToggle(swUserPreferenceToggle_e.swDisplaySketches))
     End Sub
 
     <Fact>
     Public Sub NoViewAndNoSolidBodyEndTheRunWithTheirMessagesInTheDialog()
-        For Each c In {Tuple.Create(True, "", "No view exists on this sheet."),
+        ' The no-view drawing has its view on a second sheet: the current sheet has none.
+        For Each c In {Tuple.Create(True, "</sheet><sheet name=""Sheet2"">" & FrontView, "No view exists on this sheet."),
                        Tuple.Create(False, FrontView, "No solid body exists in the part.")}
             Dim app As SldWorks = Nothing
             Dim drawing As DrawingDoc = OpenModel(app, c.Item1, Cavity("B-P1", "2", 20, 60), c.Item2)

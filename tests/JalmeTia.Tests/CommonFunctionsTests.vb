@@ -192,6 +192,10 @@ Public Class CommonFunctionsTests
         ' Storing on the existing attribute leaves the stored value alone.
         CommonFunctions.StoreVirtualPartAttribute(app, part)
         Assert.Equal("5", CommonFunctions.GetStoredVirtualPartAttribute(app, part, CommonFunctions.ATTB_VESTVIRTUALSLOTS))
+        ' A value for a parameter the feature lacks is stored, and the others are kept.
+        CommonFunctions.SetVirtualPartAttribute(app, part, CommonFunctions.ATTB_VESTVIRTUALCAVITIES, "12")
+        Assert.Equal("12", CommonFunctions.GetStoredVirtualPartAttribute(app, part, CommonFunctions.ATTB_VESTVIRTUALCAVITIES))
+        Assert.Equal("5", CommonFunctions.GetStoredVirtualPartAttribute(app, part, CommonFunctions.ATTB_VESTVIRTUALSLOTS))
         Assert.Equal("", CommonFunctions.GetStoredVirtualPartAttribute(app, part, "NoSuchParameter"))
         Dim other As PartDoc = PartModel.Open(app, "")
         Assert.Equal("", CommonFunctions.GetStoredVirtualPartAttribute(app, other, CommonFunctions.ATTB_VESTVIRTUALSLOTS))
@@ -318,6 +322,11 @@ Public Class CommonFunctionsTests
         Assert.Equal("0.3", expand("$OFFSET", False, False)) ' the dimension no longer matches the stored value
         Assert.Equal("1 + 0.3", expand("$DEPTH + $OFFSET", True, True))
         Assert.Equal(0.75, CommonFunctions.GetUnderOffset(PartModel.Data(app, part, "VUC"), swLengthUnit_e.swMM))
+        ' A parent GUID that is gone adds no parent depth; an undercut with nothing after its sketch has no offset.
+        Dim lone As PartDoc = PartModel.Open(app, PartModel.Cavity("UC", PartModel.Params("CavityType=UnderCut", "Free1=G-GONE", "Circle0Depth=1/2", "Circle0Angle=0.2")) &
+            PartModel.Cavity("BARE", "", "<feature type='ProfileFeature' name='BARE-Sketch'/>"))
+        Assert.Equal("0.7", CommonFunctions.GetUnderCutDimValues(app, lone, "$DEPTH", PartModel.Data(app, lone, "UC"), False, True, False, 0S, 3, swLengthUnit_e.swMM))
+        Assert.Equal(0.0, CommonFunctions.GetUnderOffset(PartModel.Data(app, lone, "BARE"), swLengthUnit_e.swMM))
     End Sub
 
     Private Shared Function NetPart(ByRef app As SldWorks) As PartDoc

@@ -120,6 +120,13 @@ Public Class DialogTests
             dlg = Show(app, drw, "4711")
             Assert.False(IsOpen(dlg))
 
+            ' a drawing whose part cannot be found
+            Dim noPart As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".model.xml")
+            IO.File.WriteAllText(noPart, "<model><drawing path=""C:\M\Lost.SLDDRW""><sheet name=""Sheet1""><view name=""B"" orientation=""front""/></sheet></drawing></model>")
+            Dim app2 As New SldWorks()
+            dlg = Show(app2, app2.OpenModelFile(noPart))
+            Assert.False(IsOpen(dlg))
+
             ' a virtual-cavity part, with the texts of a manager handed over by SetResourceManager
             CommonFunctions.StoreVirtualPartAttribute(app, part)
             Dim strings As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
@@ -172,6 +179,29 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub CreateSavesAndUsesTheChoicesOnTheForm()
+        Try
+            Sample.FreshSettings()
+            Dim app As SldWorks = Nothing
+            Dim drw As DrawingDoc = Sample.Open(app)
+            Dim dlg As FAutoDimension = Show(app, drw)
+            Ctl(Of TextBox)(dlg, "TextOffSet").Text = "8"
+            Ctl(Of RadioButton)(dlg, "OptAXTop").Checked = True
+            Assert.Empty(MessageBoxes.Answering(Sub() Ctl(Of Button)(dlg, "CmdStartAutoDimensioning").PerformClick()))
+            Dim saved As SettingFields = New Settings().GetSettings()
+            Assert.Equal({8.0, 0.2}, {saved.DimTextOffsetMM, saved.DimTextOffset})
+            Assert.Equal(CommonEnumsAndFunctions.VerticalDimPositionEnum.Top, saved.FaceTop_Xdim)
+            ' view A's X ordinates sit above the view, as the form asked
+            Dim a As SolidWorks.Interop.sldworks.View = CType(drw.GetFirstView, SolidWorks.Interop.sldworks.View).GetNextView
+            Dim top As Double = CType(a.GetOutline, Double())(3)
+            Dim xs = CType(a.GetAnnotations, Object()).Cast(Of Annotation).Where(Function(d) d.DimensionKind = "ordinate horizontal").ToList()
+            Assert.True(xs.Count > 0 AndAlso xs.All(Function(d) d.TextY > top))
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OptionsDialogSavesWhatTheNextCreateUses()
         Try
             Sample.FreshSettings()
@@ -198,6 +228,7 @@ Public Class DialogTests
             timer.Dispose()
             Assert.Same(dlg, owner)
             Assert.Equal(3.0, New Settings().GetSettings().DimTextOffsetMM)
+            Assert.Equal("3", Ctl(Of TextBox)(dlg, "TextOffSet").Text)
 
             Dim seen As List(Of String) = MessageBoxes.Answering(Sub() Ctl(Of Button)(dlg, "CmdStartAutoDimensioning").PerformClick())
             Assert.Equal({"MDTools 965: Dimension offset value cannot be less than 5 mm"}, seen)
@@ -230,12 +261,12 @@ Public Class DialogTests
             Dim box As TextBox = Ctl(Of TextBox)(dlg, "TextOffSet")
             box.Text = "abc"
             Assert.Equal(Drawing.Color.Red, box.ForeColor)
-            box.Text = "0.25"
+            box.Text = "12.5"
             Assert.Equal(Drawing.Color.Black, box.ForeColor)
             ' entering the box selects its whole text
             box.Select(0, 0)
             dlg.ActiveControl = box
-            Assert.Equal("0.25", box.SelectedText)
+            Assert.Equal("12.5", box.SelectedText)
             ' Tab, then Enter creates
             dlg.ActiveControl = Ctl(Of Button)(dlg, "btnConfigOptions")
             Assert.True(Press(dlg, Keys.Tab))
