@@ -14,7 +14,7 @@ Partial Public Class CAutoDimImpl
     ''' centres by view X and dimensions them along the view's vertical axis; the second groups them
     ''' by view Y and dimensions them along the horizontal axis. Each pass maps the block origin and
     ''' a far block point into view coordinates, selects a block edge found by probing from the
-    ''' origin, appends one point per group, and creates the dimension once. Under OPPOSE, groups
+    ''' origin, appends one point per group, and creates the dimension once. Under BothSides, groups
     ''' nearer the far side are held back and dimensioned in a later round. Length and width edges
     ''' are added once, and failed point selections go to missingCavityCollectionA.
     ''' </summary>
@@ -250,9 +250,9 @@ Partial Public Class CAutoDimImpl
                     End If
 
                     LocX = (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0))
-                    ' UP places the text DIMSHIFTVALUE above oNextPtInView when YDir is positive
+                    ' Top places the text DIMSHIFTVALUE above oNextPtInView when YDir is positive
                     ' and above oOriginInView otherwise, always offset in +Y.
-                    If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.UP) Then
+                    If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
 
                         If (YDir > 0) Then
 
@@ -270,7 +270,7 @@ Partial Public Class CAutoDimImpl
                             ' getIsDimensionedFromThisCav get a point selected. Unflagged groups
                             ' are skipped and never listed as missing.
                             If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
-                                ' UP selects the group's point at minOrd, using the first cavity's
+                                ' Top selects the group's point at minOrd, using the first cavity's
                                 ' X and Z, with Append True so it joins the edge already selected.
                                 boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), minOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
@@ -306,8 +306,8 @@ Partial Public Class CAutoDimImpl
                         End If
 
 
-                    ElseIf (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.DOWN) Then
-                        ' DOWN mirrors UP. The text goes DIMSHIFTVALUE below oOriginInView when
+                    ElseIf (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Bottom) Then
+                        ' Bottom mirrors Top. The text goes DIMSHIFTVALUE below oOriginInView when
                         ' YDir is positive and below oNextPtInView otherwise, and the group's
                         ' point at maxOrd is selected instead of minOrd.
                         If YDir > 0 Then 'Manifold view can show face up or down.
@@ -321,7 +321,7 @@ Partial Public Class CAutoDimImpl
 
                         If DrawingSetting.DimAllCavity = False Then 'Dimension only when single dimension displayed per site specification
                             If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
-                                ' Same selection, missing-cavity and first-dimension steps as UP,
+                                ' Same selection, missing-cavity and first-dimension steps as Top,
                                 ' but at maxOrd.
                                 boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), maxOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
@@ -347,8 +347,8 @@ Partial Public Class CAutoDimImpl
                             End If
                         End If
 
-                    ElseIf (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.OPPOSE) Then
-                        ' OPPOSE splits groups by which block end they are nearer. With YDir
+                    ElseIf (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.BothSides) Then
+                        ' BothSides splits groups by which block end they are nearer. With YDir
                         ' positive, a group whose minOrd is closer to the origin than its maxOrd
                         ' is to the far point is dimensioned now, below the origin, from its
                         ' maxOrd point. Otherwise its minOrd point is queued for the far-side
@@ -484,11 +484,11 @@ Partial Public Class CAutoDimImpl
                                 ' The flag is set as soon as the far edge is selected.
                                 BlockLengthDimensioned = True
 
-                                ' LocY follows the same UP or DOWN side rule as the cavity
+                                ' LocY follows the same Top or Bottom side rule as the cavity
                                 ' ordinates, with oOtherEdge's view X as the placement X.
                                 If (firstTime) Then
 
-                                    If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.UP) Then
+                                    If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                         If YDir > 0 Then 'Manifold view can show face up or down.
                                             LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
                                         Else
@@ -538,7 +538,7 @@ Partial Public Class CAutoDimImpl
                                 ' Marks the width done as soon as its edge is selected.
                                 BlockWidthDimensioned = True
                                 If (firstTime) Then
-                                    If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.UP) Then
+                                    If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                         If YDir > 0 Then 'Manifold view can show face up or down.
                                             LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
                                         Else
@@ -569,14 +569,14 @@ Partial Public Class CAutoDimImpl
             ' Releases this pass's transformed list. The horizontal pass builds a new one from
             ' oCavityListOnFaceTemp.
             oCavityListOnFace = Nothing
-            ' Returns the drawing to selection mode before the OPPOSE round or the next pass
+            ' Returns the drawing to selection mode before the BothSides round or the next pass
             ' starts.
             DrawingDocumentObj.SetPickMode()
 
 
-            ' OPPOSE far-side round: the edge is selected again, the queued points are appended,
+            ' BothSides far-side round: the edge is selected again, the queued points are appended,
             ' and one new dimension is placed on the side opposite the first-round ones.
-            If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.OPPOSE) Then
+            If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.BothSides) Then
 
                 ' firstTime is reset so the queued points get their own dimension, separate from
                 ' the first round's.
@@ -627,7 +627,7 @@ Partial Public Class CAutoDimImpl
                         If (firstTime) Then
                             ' The text goes DIMSHIFTVALUE above the far point when YDir is
                             ' positive and below it otherwise, opposite to where first-round
-                            ' OPPOSE groups were placed. X is again 0.0127 less than the origin's
+                            ' BothSides groups were placed. X is again 0.0127 less than the origin's
                             ' view X.
                             If YDir > 0 Then 'Manifold view can show face up or down.
                                 If (oModelDocExtension.AddOrdinateDimension(3, ((DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127), ((DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE), 0.0#) = 0) Then
@@ -661,10 +661,10 @@ Partial Public Class CAutoDimImpl
                         If boolstat Then
                             DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
                             BlockLengthDimensioned = True
-                            ' Placement follows the UP or DOWN rule with oOtherEdge's view X, and
+                            ' Placement follows the Top or Bottom rule with oOtherEdge's view X, and
                             ' firstTime is cleared so the width step below only adds its edge.
                             If (firstTime) Then
-                                If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.UP) Then
+                                If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                     If YDir > 0 Then
                                         LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
                                     Else
@@ -705,7 +705,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
                             BlockWidthDimensioned = True
                             If (firstTime) Then
-                                If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.UP) Then
+                                If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                     If YDir > 0 Then
                                         LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
                                     Else
@@ -871,10 +871,10 @@ Partial Public Class CAutoDimImpl
 
                     ' The row's view Y is the placement Y for this pass's dimension.
                     LocY = (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1))
-                    ' DOWN places the text DIMSHIFTVALUE below the origin's view X when XDir is
+                    ' Left places the text DIMSHIFTVALUE below the origin's view X when XDir is
                     ' positive, and below the far point's otherwise. It selects the row's point at
                     ' maxOrd.
-                    If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.DOWN) Then
+                    If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                         If XDir > 0 Then
                             LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
                         Else
@@ -908,8 +908,8 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.UP) Then
-                        ' UP offsets the text DIMSHIFTVALUE in +X past the far point when XDir is
+                    ElseIf (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Right) Then
+                        ' Right offsets the text DIMSHIFTVALUE in +X past the far point when XDir is
                         ' positive, and past the origin otherwise.
                         If XDir > 0 Then
                             LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
@@ -920,7 +920,7 @@ Partial Public Class CAutoDimImpl
                         End If
                         If (DrawingSetting.DimAllCavity = False) Then
                             If (oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then
-                                ' UP selects the row's point at minOrd.
+                                ' Right selects the row's point at minOrd.
                                 boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
                                     AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
@@ -943,8 +943,8 @@ Partial Public Class CAutoDimImpl
                             End If
                         End If
 
-                    ElseIf (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.OPPOSE) Then
-                        ' OPPOSE along X: with XDir positive, a row whose minOrd is closer to the
+                    ElseIf (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.BothSides) Then
+                        ' BothSides along X: with XDir positive, a row whose minOrd is closer to the
                         ' origin than its maxOrd is to the far point is dimensioned now, at origin
                         ' X minus DIMSHIFTVALUE, from its maxOrd point. Otherwise its minOrd point
                         ' is queued.
@@ -1061,10 +1061,10 @@ Partial Public Class CAutoDimImpl
                                 DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
 
                                 BlockLengthDimensioned = True
-                                ' Placement X follows the DOWN or UP rule of the row ordinates,
+                                ' Placement X follows the Left or Right rule of the row ordinates,
                                 ' and placement Y is the far face's view Y.
                                 If (firstTime) Then
-                                    If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.DOWN) Then
+                                    If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                         If XDir > 0 Then
                                             LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
                                         Else
@@ -1115,7 +1115,7 @@ Partial Public Class CAutoDimImpl
                                 DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
                                 BlockWidthDimensioned = True
                                 If (firstTime) Then
-                                    If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.DOWN) Then
+                                    If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                         If XDir > 0 Then
                                             LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
                                         Else
@@ -1149,9 +1149,9 @@ Partial Public Class CAutoDimImpl
             oCavityListOnFace = Nothing
             DrawingDocumentObj.SetPickMode()
 
-            ' OPPOSE far-side round along X: the edge is selected again, the queued points are
+            ' BothSides far-side round along X: the edge is selected again, the queued points are
             ' appended, and one dimension is created beyond the far point.
-            If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.OPPOSE) Then
+            If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.BothSides) Then
 
                 ' Reset so the queued rows get a dimension of their own.
                 firstTime = True
@@ -1231,7 +1231,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
                             BlockLengthDimensioned = True
                             If (firstTime) Then
-                                If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.DOWN) Then
+                                If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                     If XDir > 0 Then
                                         LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
                                     Else
@@ -1275,7 +1275,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
                             BlockWidthDimensioned = True
                             If (firstTime) Then
-                                If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.DOWN) Then
+                                If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                     If XDir > 0 Then
                                         LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
                                     Else

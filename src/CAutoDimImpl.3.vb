@@ -22,7 +22,7 @@ Partial Public Class CAutoDimImpl
     ''' that share a view X and measures them along view Y from the block edge through a chosen
     ''' corner; the second groups centres that share a view Y and measures them along view X.
     ''' Each pass copies the cavity list into view coordinates and sorts it, probes for the base
-    ''' edge, then selects one sketch point per group. With the Middle or Center setting, groups
+    ''' edge, then selects one sketch point per group. With the BothSides setting, groups
     ''' nearer the far side are deferred to a second chain on the same base edge.
     ''' </summary>
     Private Sub DimesionFaceB()
@@ -229,10 +229,10 @@ Partial Public Class CAutoDimImpl
                 End If
                 LocX = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
 
-                ' Below: the text line is DIMSHIFTVALUE past the origin line when YDir is
+                ' Top: the text line is DIMSHIFTVALUE past the origin line when YDir is
                 ' negative, otherwise past the far-point line, and each group is picked at its
                 ' lowest Y, minOrd.
-                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Below Then
+                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
                     If YDir < 0 Then
                         LocY = oOriginInView.ArrayData(1) + MAutoDim.DIMSHIFTVALUE
                     Else
@@ -278,8 +278,8 @@ Partial Public Class CAutoDimImpl
                         End If
                     End If
 
-                ElseIf DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Above Then
-                    ' Above mirrors Below: the text line sits DIMSHIFTVALUE short of the
+                ElseIf DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Bottom Then
+                    ' Bottom mirrors Top: the text line sits DIMSHIFTVALUE short of the
                     ' far-point line when YDir is negative, else short of the origin line, and
                     ' each group is picked at its highest Y, maxOrd.
                     If YDir < 0 Then
@@ -314,8 +314,8 @@ Partial Public Class CAutoDimImpl
                         End If
                     End If
 
-                ElseIf DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Middle Then
-                    ' Middle splits the groups between two chains by nearness to each block
+                ElseIf DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.BothSides Then
+                    ' BothSides splits the groups between two chains by nearness to each block
                     ' side. With YDir negative, a group whose minOrd is closer to the
                     ' far-point line than its maxOrd is to the origin line is deferred; the
                     ' rest are dimensioned now from the origin side.
@@ -455,7 +455,7 @@ Partial Public Class CAutoDimImpl
                             ' later attempt from probing for the length again.
                             BlockLengthDimensioned = True
                             If firstTime Then
-                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Below Then
+                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + MAutoDim.DIMSHIFTVALUE
                                     Else
@@ -504,7 +504,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             BlockHeightDimensioned = True
                             If firstTime Then
-                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Below Then
+                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + MAutoDim.DIMSHIFTVALUE
                                     Else
@@ -542,9 +542,9 @@ Partial Public Class CAutoDimImpl
         ' Pick mode is restored once the first chain's selections are done, before any
         ' deferred chain begins.
         DrawingDocumentObj.SetPickMode
-        ' The deferred chain runs only for Middle; it finds the same base edge with a fresh
+        ' The deferred chain runs only for BothSides; it finds the same base edge with a fresh
         ' probe, Append False, so its selection starts from the edge alone.
-        If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Middle Then
+        If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.BothSides Then
 
             DrawingDocumentObj.ActivateView(oDrgView.Name)
 
@@ -627,7 +627,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             BlockLengthDimensioned = True
                             If firstTime Then
-                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Below Then
+                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + MAutoDim.DIMSHIFTVALUE
                                     Else
@@ -678,7 +678,7 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             BlockHeightDimensioned = True
                             If firstTime Then
-                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Below Then
+                                If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + MAutoDim.DIMSHIFTVALUE
                                     Else
@@ -935,8 +935,8 @@ Partial Public Class CAutoDimImpl
                         End If
 
                     End If
-                ElseIf DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Center Then
-                    ' Center splits groups as Middle does on the other axis. With XDir
+                ElseIf DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.BothSides Then
+                    ' BothSides splits groups as it does on the other axis. With XDir
                     ' positive, a group whose minOrd lies closer to the origin than its maxOrd
                     ' lies to the far point is dimensioned now at maxOrd; otherwise its minOrd
                     ' end is deferred.
@@ -1142,9 +1142,9 @@ Partial Public Class CAutoDimImpl
 
         DrawingDocumentObj.SetPickMode
 
-        ' Center's deferred chain resets firstTime before probing, and the block checks below
+        ' The BothSides deferred chain resets firstTime before probing, and the block checks below
         ' sit outside the base-edge test, so they run even if no base edge is found.
-        If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Center Then
+        If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.BothSides Then
 
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             firstTime = True

@@ -13,7 +13,7 @@ Partial Public Class CAutoDimImpl
     ''' grouping cavities by view X and then by view Y; other views are left alone. Each pass
     ''' rebuilds the cavity list from oCavityListOnFaceTemp, finds the block's origin corner and
     ''' next point, probes for a block edge to start the selection, then appends one sketch point
-    ''' per group, and the first pick creates the dimension. Under the Both settings, groups nearer
+    ''' per group, and the first pick creates the dimension. Under the BothSides settings, groups nearer
     ''' the far side get a second chain. Block length and width edges are added once across views
     ''' through shared flags, and unpickable cavities go to missingCavityCollectionC.
     ''' </summary>
@@ -178,7 +178,7 @@ Partial Public Class CAutoDimImpl
             ' length and width steps after the loop need it to be False, meaning a chain has
             ' already been started.
             firstTime = True
-            ' Collects the points of groups that the Both setting sends to the other side. It is
+            ' Collects the points of groups that the BothSides setting sends to the other side. It is
             ' created before the found test, so the later loop sees an empty collection when no
             ' edge was found.
             oPtsOnOtherSide = New Collection
@@ -215,8 +215,8 @@ Partial Public Class CAutoDimImpl
                     End If
                     LocX = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
                     'For Cavity on same ord coordinate only one dimension is to be created.
-                    If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Left Then
-                        ' For Left, LocY puts the row DIMSHIFTVALUE beyond origin Y when YDir is
+                    If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Top Then
+                        ' For Top, LocY puts the row DIMSHIFTVALUE beyond origin Y when YDir is
                         ' negative, and beyond the next point's Y otherwise.
                         If YDir < 0 Then
                             LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
@@ -228,7 +228,7 @@ Partial Public Class CAutoDimImpl
                         ' not recorded as missing. With DimAllCavity, every group is picked.
                         If Not DrawingSetting.DimAllCavity Then 'If Not Cavity to be dimensioned.
                             If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
-                                ' Left picks the group's point at minOrd with Append True, adding
+                                ' Top picks the group's point at minOrd with Append True, adding
                                 ' it to the base edge that is already selected. A failed pick
                                 ' records only the group's first cavity, by name.
                                 boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), minOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
@@ -261,7 +261,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Right Then
+                    ElseIf DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Bottom Then
                         If YDir < 0 Then
                             LocY = oNextPtInView.ArrayData(1) - DIMSHIFTVALUE
                         Else
@@ -293,7 +293,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Both Then
+                    ElseIf DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.BothSides Then
                         If YDir < 0 Then
                             ' With a negative YDir, a group is stored when its lowest Y is nearer
                             ' the next point than its highest Y is to the origin. Example: origin
@@ -319,7 +319,7 @@ Partial Public Class CAutoDimImpl
                                 End If
                             Else
                                 ' Groups kept on this side in a view with negative YDir use the
-                                ' Left placement, with the row DIMSHIFTVALUE beyond origin Y and
+                                ' Top placement, with the row DIMSHIFTVALUE beyond origin Y and
                                 ' each point picked at minOrd.
                                 LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                 If Not DrawingSetting.DimAllCavity Then 'If Not Cavity to be dimensioned.
@@ -357,7 +357,7 @@ Partial Public Class CAutoDimImpl
                             ' 0.15 compares 0.02 with 0.15 and is picked now. A group from 0.26 to
                             ' 0.28 compares 0.16 with 0.02 and is stored.
                             If System.Math.Abs(minOrd - oOriginInView.ArrayData(1)) < System.Math.Abs(maxOrd - oNextPtInView.ArrayData(1)) Then
-                                ' Kept groups follow the Right placement for a positive YDir, with
+                                ' Kept groups follow the Bottom placement for a positive YDir, with
                                 ' the row DIMSHIFTVALUE short of origin Y and each point picked at
                                 ' maxOrd.
                                 LocY = oOriginInView.ArrayData(1) - DIMSHIFTVALUE
@@ -437,7 +437,7 @@ Partial Public Class CAutoDimImpl
                             ' created.
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Left Then
+                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -479,7 +479,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Left Then
+                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -508,10 +508,10 @@ Partial Public Class CAutoDimImpl
             ' Returning to pick mode ends the dimensioning command begun by AddOrdinateDimension
             ' before the next chain starts.
             DrawingDocumentObj.SetPickMode()
-            ' Second X chain, for the groups stored on the other side. Under Both it runs even
+            ' Second X chain, for the groups stored on the other side. Under BothSides it runs even
             ' when oPtsOnOtherSide is empty, and in that case the block steps below may still
             ' start a chain of their own.
-            If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Both Then
+            If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.BothSides Then
 
                 'Dimension the cavities collected for the other side
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
@@ -583,9 +583,9 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                ' This code runs only under Both, so the Left test is False and
-                                ' the row uses the Right placement.
-                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Left Then
+                                ' This code runs only under BothSides, so the Top test is False and
+                                ' the row uses the Bottom placement.
+                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -625,7 +625,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Left Then
+                                If DrawingSetting.FaceBottom_Xdim = VESTDrawingGenerator965.CommonEnumsAndFunctions.VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -774,9 +774,9 @@ Partial Public Class CAutoDimImpl
                     LocY = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                     'For Cavity on same ord coordinate only one dimension is to be created.
 
-                    'Check for Both condition
-                    If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
-                        ' Down places the chain DIMSHIFTVALUE before origin X when XDir is positive,
+                    'Check for BothSides condition
+                    If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Left Then
+                        ' Left places the chain DIMSHIFTVALUE before origin X when XDir is positive,
                         ' and before the next point's X otherwise. Each group is picked at maxOrd.
                         If XDir > 0 Then
                             LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
@@ -809,7 +809,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Up Then
+                    ElseIf DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Right Then
                         If XDir > 0 Then
 
                             LocX = oNextPtInView.ArrayData(0) + DIMSHIFTVALUE
@@ -840,7 +840,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Both Then
+                    ElseIf DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.BothSides Then
                         If XDir > 0 Then
 
                             ' With a positive XDir, a group stays when its lowest X is nearer
@@ -966,7 +966,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Left Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1016,7 +1016,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Left Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1047,7 +1047,7 @@ Partial Public Class CAutoDimImpl
 
             ' Second Y chain for the stored points, mirroring the X pass: reselect the base edge
             ' with Append False, then append each stored point.
-            If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Both Then
+            If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.BothSides Then
                 firstTime = True
                 'Dimension the cavities collected for the other side
 
@@ -1104,7 +1104,7 @@ Partial Public Class CAutoDimImpl
                 End If
 
                 ' As in the X pass, these block steps need no started chain, and because
-                ' FaceBottom_Ydim is Both here, they use the Up placement.
+                ' FaceBottom_Ydim is BothSides here, they use the Right placement.
                 If strFaceTOPutBlockLength = sDrgViewName And Not BlockLengthDimensioned Then
 
                     ' makes a block line as perpendicular to x-direction of that view and find dimension point.
@@ -1133,7 +1133,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Left Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1184,7 +1184,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Down Then
+                                If DrawingSetting.FaceBottom_Ydim = VESTDrawingGenerator965.CommonEnumsAndFunctions.HorizontalDimPositionEnum.Left Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else

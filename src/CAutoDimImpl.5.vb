@@ -19,7 +19,7 @@ Partial Public Class CAutoDimImpl
     ''' filled from oCavityListOnFaceTemp and transformed into the view. The first pass sorts
     ''' cavities by X and groups those sharing an X value. It probes for a base edge along a line
     ''' through the origin, selects one sketch point per group and adds a single type-3 ordinate
-    ''' dimension; the second pass does the same along Y with type 2. In MicroHoles mode, groups
+    ''' dimension; the second pass does the same along Y with type 2. In BothSides mode, groups
     ''' lying nearer the far side are deferred and dimensioned afterwards from a base edge of their
     ''' own. Block height and width ordinates are added in whichever pass matches their direction,
     ''' and cavities whose points cannot be selected are added to missingCavityCollectionD.
@@ -190,7 +190,7 @@ Partial Public Class CAutoDimImpl
         ' selected group point.
         firstTime = True
 
-        ' Holds the three-coordinate points of groups deferred in MicroHoles mode; it is created
+        ' Holds the three-coordinate points of groups deferred in BothSides mode; it is created
         ' before the notFound check, so it is empty rather than Nothing when the deferred loop
         ' reads its Count.
         oPtsOnOtherSide = New Collection
@@ -226,8 +226,8 @@ Partial Public Class CAutoDimImpl
                 ' 0.0127 before use, so the cavity's own X never places the dimension text.
                 LocX = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
                 'If the vertical dimensions of the face D needs to be put outside the LH view then
-                If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.OutsideView Then
-                    ' Outside placement puts the text DIMSHIFTVALUE above the origin's Y when YDir
+                If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
+                    ' Top placement puts the text DIMSHIFTVALUE above the origin's Y when YDir
                     ' is negative and above the next point's Y otherwise; each group is
                     ' represented by its smallest Y, minOrd.
                     If YDir < 0 Then
@@ -278,10 +278,10 @@ Partial Public Class CAutoDimImpl
                             firstTime = False
                         End If
                     End If
-                ElseIf DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.InsideView Then
+                ElseIf DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Bottom Then
                     'If the vertical dimensions of the face D needs to be put inside the LH view then
                     If YDir < 0 Then
-                        ' Inside placement mirrors the outside case: the text goes DIMSHIFTVALUE
+                        ' Bottom placement mirrors the Top case: the text goes DIMSHIFTVALUE
                         ' below the next point when YDir is negative and below the origin
                         ' otherwise, and each group is represented by its largest Y, maxOrd.
                         LocY = oNextPtInView.ArrayData(1) - DIMSHIFTVALUE
@@ -318,10 +318,10 @@ Partial Public Class CAutoDimImpl
                             firstTime = False
                         End If
                     End If
-                ElseIf DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.MicroHoles Then
+                ElseIf DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.BothSides Then
                     'Dimension to the micro holes
                     If YDir < 0 Then
-                        ' MicroHoles picks a side per group. With YDir negative, the smallest Y is
+                        ' BothSides picks a side per group. With YDir negative, the smallest Y is
                         ' compared with the next point and the largest with the origin; if the
                         ' smallest is closer, the maxOrd point is deferred. Example: origin Y
                         ' 0.30, next Y 0.10, minOrd 0.12 and maxOrd 0.25 give 0.02 < 0.05, so (X,
@@ -464,7 +464,7 @@ Partial Public Class CAutoDimImpl
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
 
                         If firstTime Then
-                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
                                 If YDir < 0 Then
                                     LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                 Else
@@ -519,7 +519,7 @@ Partial Public Class CAutoDimImpl
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
 
                         If firstTime Then
-                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
                                 If YDir < 0 Then
                                     LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                 Else
@@ -553,8 +553,8 @@ Partial Public Class CAutoDimImpl
         DrawingDocumentObj.SetPickMode()
 
         'Dimension the points collected on the other side of the face D
-        If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.MicroHoles Then
-            ' Runs only in MicroHoles mode, after the cavity pass and its SetPickMode, so the
+        If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.BothSides Then
+            ' Runs only in BothSides mode, after the cavity pass and its SetPickMode, so the
             ' deferred points get a separate ordinate dimension with a base edge of their own.
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             boolstat = False
@@ -646,11 +646,11 @@ Partial Public Class CAutoDimImpl
                         'Statement to zoom into the cavity
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
                         If firstTime Then
-                            ' Inside this MicroHoles-only block the Else branch is the one taken:
+                            ' Inside this BothSides-only block the Else branch is the one taken:
                             ' the text goes DIMSHIFTVALUE below the next point's Y when YDir is
                             ' negative and below the origin's Y otherwise, at the other edge
                             ' point's X.
-                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
                                 If YDir < 0 Then
                                     LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                 Else
@@ -701,7 +701,7 @@ Partial Public Class CAutoDimImpl
                         'Statement to zoom into the cavity
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
                         If firstTime Then
-                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
                                 If YDir < 0 Then
                                     LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                 Else
@@ -860,10 +860,10 @@ Partial Public Class CAutoDimImpl
                 ' As with LocX in the first pass, LocY only matters in the first-time branches,
                 ' where it is replaced before use.
                 LocY = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
-                ' Outside placement for this pass puts the text DIMSHIFTVALUE left of the next
+                ' Left placement for this pass puts the text DIMSHIFTVALUE left of the next
                 ' point's X when XDir is negative and left of the origin's X otherwise; each group
                 ' is represented by its largest X, maxOrd.
-                If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.OutsideView Then
+                If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
                     If XDir < 0 Then
                         LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                     Else
@@ -900,8 +900,8 @@ Partial Public Class CAutoDimImpl
                             firstTime = False
                         End If
                     End If
-                ElseIf DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.InsideView Then
-                    ' Inside placement puts the text DIMSHIFTVALUE right of the origin's X when
+                ElseIf DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Right Then
+                    ' Right placement puts the text DIMSHIFTVALUE right of the origin's X when
                     ' XDir is negative and right of the next point's X otherwise, using each
                     ' group's smallest X, minOrd.
                     If XDir < 0 Then
@@ -939,8 +939,8 @@ Partial Public Class CAutoDimImpl
                             firstTime = False
                         End If
                     End If
-                ElseIf DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.MicroHoles Then
-                    ' MicroHoles along X mirrors the first pass: with XDir negative, a group whose
+                ElseIf DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.BothSides Then
+                    ' BothSides along X mirrors the first pass: with XDir negative, a group whose
                     ' smallest X is closer to the next point than its largest is to the origin has
                     ' its maxOrd point deferred; otherwise its minOrd point is selected now, with
                     ' text DIMSHIFTVALUE right of the origin.
@@ -1069,7 +1069,7 @@ Partial Public Class CAutoDimImpl
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
 
                         If firstTime Then
-                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir < 0 Then
                                     LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                 Else
@@ -1121,7 +1121,7 @@ Partial Public Class CAutoDimImpl
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
 
                         If firstTime Then
-                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir < 0 Then
                                     LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                 Else
@@ -1153,7 +1153,7 @@ Partial Public Class CAutoDimImpl
         DrawingDocumentObj.SetPickMode()
 
         'Dimension the points collected on the other side of the bottom left facet
-        If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.MicroHoles Then
+        If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.BothSides Then
             ' Deferred points of the second pass get their own base edge, probed along the
             ' horizontal line through the origin from index 99 down to 4 with Append False.
             DrawingDocumentObj.ActivateView(oDrgView.Name)
@@ -1236,10 +1236,10 @@ Partial Public Class CAutoDimImpl
                         'Statement to zoom into the cavity
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
                         If firstTime Then
-                            ' Inside this MicroHoles-only block the Else branch is taken: the text
+                            ' Inside this BothSides-only block the Else branch is taken: the text
                             ' goes DIMSHIFTVALUE right of the origin's X when XDir is negative and
                             ' right of the next point's X otherwise, at the other edge point's Y.
-                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir < 0 Then
                                     LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                 Else
@@ -1290,7 +1290,7 @@ Partial Public Class CAutoDimImpl
                         'Statement to zoom into the cavity
                         DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
                         If firstTime Then
-                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.OutsideView Then
+                            If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir < 0 Then
                                     LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                 Else

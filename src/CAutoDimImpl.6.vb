@@ -247,10 +247,10 @@ Partial Public Class CAutoDimImpl
                     ' LocX, the cavity X, is used as the text position only when the chain's first
                     ' dimension is created. Later cavities are only selected.
                     LocX = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
-                    ' With the bottom-left setting, LocY is DIMSHIFTVALUE greater than the datum Y
+                    ' With the Top setting, LocY is DIMSHIFTVALUE greater than the datum Y
                     ' when YDir is negative, or than the next point's Y otherwise. Each group is
                     ' picked at its lowest Y, minOrd.
-                    If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.bottomMostLeftDim Then
+                    If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Top Then
                         If YDir < 0 Then
                             LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                         Else
@@ -297,8 +297,8 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.bottomMostRightDim Then
-                        ' The bottom-right setting mirrors bottom-left. LocY is DIMSHIFTVALUE
+                    ElseIf DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Bottom Then
+                        ' The Bottom setting mirrors Top. LocY is DIMSHIFTVALUE
                         ' below the other boundary, and each group is picked at its highest Y,
                         ' maxOrd.
                         If YDir < 0 Then
@@ -335,8 +335,8 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.topMostLeftDim Then
-                        ' The top-left setting splits the groups between two chains. Groups nearer
+                    ElseIf DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.BothSides Then
+                        ' The BothSides setting splits the groups between two chains. Groups nearer
                         ' the datum are picked now, and groups nearer the opposite boundary are
                         ' deferred to a chain built after the loop. The sign of YDir decides which
                         ' extreme of a group is compared against which boundary.
@@ -505,7 +505,7 @@ Partial Public Class CAutoDimImpl
                                 DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
 
                                 If firstTime Then
-                                    If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.bottomMostLeftDim Then
+                                    If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Top Then
                                         If YDir < 0 Then
                                             LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                         Else
@@ -566,7 +566,7 @@ Partial Public Class CAutoDimImpl
 
 
                                 If firstTime Then
-                                    If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.bottomMostLeftDim Then
+                                    If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Top Then
                                         If YDir < 0 Then
                                             LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                         Else
@@ -602,9 +602,9 @@ Partial Public Class CAutoDimImpl
             ''set the pickmode to default so that user can manually select the entities
             DrawingDocumentObj.SetPickMode()
 
-            ' The first pass's deferred chain exists only under the top-left setting, the only
+            ' The first pass's deferred chain exists only under the BothSides setting, the only
             ' FaceRight_Xdim value that fills oPtsOnOtherSide.
-            If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.topMostLeftDim Then
+            If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.BothSides Then
                 '''''
                 'For face-E
                 '''''
@@ -705,10 +705,10 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
 
                             If firstTime Then
-                                ' Under the bottom-left setting the same LocY rule as the first
-                                ' chain is used, and every other setting uses the bottom-right
+                                ' Under the Top setting the same LocY rule as the first
+                                ' chain is used, and every other setting uses the Bottom
                                 ' rule. The text X comes from the opposite-edge point.
-                                If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.bottomMostLeftDim Then
+                                If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -764,7 +764,7 @@ Partial Public Class CAutoDimImpl
                             If firstTime Then
 
 
-                                If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.bottomMostLeftDim Then
+                                If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -936,10 +936,10 @@ Partial Public Class CAutoDimImpl
                     ' the chain's dimension is created.
                     LocY = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
 
-                    ' With the left-bottom setting, LocX is DIMSHIFTVALUE below the datum X when
+                    ' With the Left setting, LocX is DIMSHIFTVALUE below the datum X when
                     ' XDir is positive, or below the next point's X otherwise. Each group is
                     ' picked at maxOrd.
-                    If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.leftMostBottomDim Then
+                    If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.Left Then
                         If XDir > 0 Then
                             LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                         Else
@@ -977,8 +977,8 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.leftMostTopDim Then
-                        ' With the left-top setting, LocX is DIMSHIFTVALUE above the next point's
+                    ElseIf DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.Right Then
+                        ' With the Right setting, LocX is DIMSHIFTVALUE above the next point's
                         ' X for positive XDir, or above the datum X otherwise. Each group is
                         ' picked at minOrd.
                         If XDir > 0 Then
@@ -1020,9 +1020,9 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.rightMostTopDim Then
-                        ' The right-top setting splits groups between a near chain and a deferred
-                        ' chain, as top-left does in the first pass, but along view X.
+                    ElseIf DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.BothSides Then
+                        ' The BothSides setting splits groups between a near chain and a deferred
+                        ' chain, as BothSides does in the first pass, but along view X.
                         If XDir > 0 Then
                             ' For example, datum X 0.00, next X 0.20 and a group from 0.03 to 0.05
                             ' give |0.03| = 0.03 against |0.05 - 0.20| = 0.15, so the group is
@@ -1180,10 +1180,10 @@ Partial Public Class CAutoDimImpl
 
                                 If firstTime Then
 
-                                    ' With the left-bottom setting, LocX follows that chain's
-                                    ' rule. Every other setting uses the left-top rule. The text Y
+                                    ' With the Left setting, LocX follows that chain's
+                                    ' rule. Every other setting uses the Right rule. The text Y
                                     ' comes from the opposite-edge point.
-                                    If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.leftMostBottomDim Then ''''06/10/2008
+                                    If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.Left Then ''''06/10/2008
                                         If XDir > 0 Then
                                             LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                         Else
@@ -1239,7 +1239,7 @@ Partial Public Class CAutoDimImpl
                                 If firstTime Then
 
 
-                                    If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.leftMostBottomDim Then
+                                    If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.Left Then
                                         If XDir > 0 Then
                                             LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                         Else
@@ -1272,9 +1272,9 @@ Partial Public Class CAutoDimImpl
             ''set the pickmode to default so that user can manually select the entities
             DrawingDocumentObj.SetPickMode()
 
-            ' The second pass's deferred chain exists only under the right-top setting, the only
+            ' The second pass's deferred chain exists only under the BothSides setting, the only
             ' FaceRight_Ydim value that fills oPtsOnOtherSide in this pass.
-            If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.rightMostTopDim Then
+            If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.BothSides Then
                 '''''
                 'For face-E
                 '''''
@@ -1374,7 +1374,7 @@ Partial Public Class CAutoDimImpl
 
                             If firstTime Then
 
-                                If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.leftMostBottomDim Then ''''06/10/2008
+                                If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.Left Then ''''06/10/2008
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1398,7 +1398,7 @@ Partial Public Class CAutoDimImpl
                         End If        'boolstat
                     End If
                 End If
-                ' The same steps apply to the block width in the right-top deferred section.
+                ' The same steps apply to the block width in the BothSides deferred section.
                 If strFaceTOPutBlockWidth = DimesionedFaceE And Not BlockWidthDimensioned Then
                     'for each cavity point on drawing of this face Xcordinate get the corrosponding bounding values
                     If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) Then
@@ -1428,7 +1428,7 @@ Partial Public Class CAutoDimImpl
                             If firstTime Then
 
 
-                                If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.leftMostBottomDim Then
+                                If DrawingSetting.FaceRight_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir > 0 Then
                                         LocX = oOriginInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else

@@ -11,7 +11,7 @@ Partial Public Class CAutoDimImpl
     ''' repeats the same steps for Y positions. Each pass copies the stored cavity list, maps the
     ''' centres into drawing space, groups cavities that share a coordinate, selects one point per
     ''' group after the base edge, and calls AddOrdinateDimension once, right after the first point
-    ''' is selected. In the avoid mode, groups closer to the far side are collected and handled in a
+    ''' is selected. In BothSides mode, groups closer to the far side are collected and handled in a
     ''' follow-up step, and failed picks go to missingCavityCollectionF. Block length and height
     ''' dimensions are tried only while their shared flags are still false, using class state such
     ''' as oDrgView, oTransform and vOutLine set beforehand.
@@ -169,7 +169,7 @@ Partial Public Class CAutoDimImpl
             'Dimension the cavities
             If boolstat Then
                 ' notFound records whether a base edge was found. Without one, this pass attempts
-                ' no cavity dimension and no block dimension, although the avoid follow-up step
+                ' no cavity dimension and no block dimension, although the BothSides follow-up step
                 ' still runs.
                 notFound = False
             Else
@@ -178,7 +178,7 @@ Partial Public Class CAutoDimImpl
             ' firstTime stays True until the single AddOrdinateDimension call of this pass has
             ' run. The block-dimension checks after the loop also read it.
             firstTime = True
-            ' Collects the points of deferred columns in avoid mode. Each entry is its own
+            ' Collects the points of deferred columns in BothSides mode. Each entry is its own
             ' three-element array of view coordinates, in the order the columns are met.
             oPtsOnOtherSide = New Collection
             If notFound = False Then
@@ -219,10 +219,10 @@ Partial Public Class CAutoDimImpl
                     ' LocX is the X of the column's first cavity. For the whole column, only that
                     ' first cavity's IsDimensionedFromThisCav flag and name are used.
                     LocX = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
-                    ' Above mode places the dimension DIMSHIFTVALUE past the far point when YDir
+                    ' Top mode places the dimension DIMSHIFTVALUE past the far point when YDir
                     ' is positive, and past the origin otherwise. The selected point is the
                     ' column's minOrd end.
-                    If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Above Then    'top,  default
+                    If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then    'top,  default
                         If YDir > 0 Then
                             LocY = oNextPtInView.ArrayData(1) + DIMSHIFTVALUE
                         Else
@@ -270,7 +270,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Bot Then
+                    ElseIf DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Bottom Then
                         If YDir > 0 Then
                             LocY = oOriginInView.ArrayData(1) - DIMSHIFTVALUE
                         Else
@@ -308,9 +308,9 @@ Partial Public Class CAutoDimImpl
                             End If
                         End If
 
-                    ElseIf DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Avoid Then
+                    ElseIf DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.BothSides Then
 
-                        ' Avoid mode either dimensions a column now on the origin side or defers
+                        ' BothSides mode either dimensions a column now on the origin side or defers
                         ' it to the far side. The choice compares how close the column's two ends
                         ' lie to the two sides.
                         If YDir < 0 Then
@@ -456,10 +456,10 @@ Partial Public Class CAutoDimImpl
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
                                 ' The block dimension's placement follows the cavity setting.
-                                ' Above puts it DIMSHIFTVALUE past the origin when YDir is
+                                ' Top puts it DIMSHIFTVALUE past the origin when YDir is
                                 ' negative and past the far point otherwise; any other setting
                                 ' puts it below the matching side.
-                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Above Then
+                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -504,7 +504,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Above Then
+                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -535,10 +535,10 @@ Partial Public Class CAutoDimImpl
             ' Returns the drawing to pick mode once this pass's selections and dimension are done.
             DrawingDocumentObj.SetPickMode()
 
-            ' The follow-up step for columns deferred in avoid mode. It runs even when the first
+            ' The follow-up step for columns deferred in BothSides mode. It runs even when the first
             ' pass found no base edge; oPtsOnOtherSide is then empty, and only block dimensions
             ' remain possible.
-            If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Avoid Then
+            If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.BothSides Then
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
                 boolstat = False
                 index = 4
@@ -614,7 +614,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Above Then
+                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -657,7 +657,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Ypos_Above Then
+                                If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
                                         LocY = oOriginInView.ArrayData(1) + DIMSHIFTVALUE
                                     Else
@@ -811,7 +811,7 @@ Partial Public Class CAutoDimImpl
                     ' Left mode places the dimension DIMSHIFTVALUE left of the far point when XDir
                     ' is negative, and left of the origin otherwise. It selects the row's maxOrd
                     ' end.
-                    If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Left Then
+                    If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                         If XDir < 0 Then
                             LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                         Else
@@ -853,7 +853,7 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Right Then
+                    ElseIf DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Right Then
                         If XDir < 0 Then
                             LocX = oOriginInView.ArrayData(0) + DIMSHIFTVALUE
                         Else
@@ -893,8 +893,8 @@ Partial Public Class CAutoDimImpl
                                 firstTime = False
                             End If
                         End If
-                    ElseIf DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Avoid Then
-                        ' In avoid mode with XDir negative, a row is deferred with its maxOrd end
+                    ElseIf DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.BothSides Then
+                        ' In BothSides mode with XDir negative, a row is deferred with its maxOrd end
                         ' when its minOrd is closer to the far point than its maxOrd is to the
                         ' origin. Otherwise it is dimensioned right of the origin from its minOrd
                         ' end.
@@ -1021,7 +1021,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Left Then
+                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then
                                         LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1068,7 +1068,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Left Then
+                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then
                                         LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1096,8 +1096,8 @@ Partial Public Class CAutoDimImpl
             oCavityListOnFace = Nothing
             DrawingDocumentObj.SetPickMode()
 
-            ' The follow-up step for rows deferred in avoid mode, mirroring the X-pass one.
-            If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Avoid Then
+            ' The follow-up step for rows deferred in BothSides mode, mirroring the X-pass one.
+            If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.BothSides Then
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
                 boolstat = False
                 index = 4
@@ -1173,7 +1173,7 @@ Partial Public Class CAutoDimImpl
 
 
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Left Then
+                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then
                                         LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
                                     Else
@@ -1219,7 +1219,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
                             If firstTime = True Then
-                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Xpos_Left Then
+                                If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then
                                         LocX = oNextPtInView.ArrayData(0) - DIMSHIFTVALUE
 

@@ -5,27 +5,14 @@
 
 Namespace VESTDrawingGenerator965.CommonEnumsAndFunctions
 
-    ''' <summary>X-dimension text side. Each face's three names (by branch position) take the values
-    ''' Top = 1 (text above), Bottom = 2 (below) and BothSides = 0 (split).</summary>
+    ''' <summary>X-dimension text side: Top = 1 (text above), Bottom = 2 (below), BothSides = 0 (split).</summary>
     Public Enum VerticalDimPositionEnum
         BothSides = 0 : Top = 1 : Bottom = 2
-        OPPOSE = 0 : UP = 1 : DOWN = 2                                   ' face A
-        Middle = 0 : Below = 1 : Above = 2                               ' face B
-        Both = 0 : Left = 1 : Right = 2                                  ' face C
-        MicroHoles = 0 : OutsideView = 1 : InsideView = 2                ' face D
-        topMostLeftDim = 0 : bottomMostLeftDim = 1 : bottomMostRightDim = 2 ' face E
-        Ypos_Avoid = 0 : Ypos_Above = 1 : Ypos_Bot = 2                   ' face F
     End Enum
 
-    ''' <summary>Y-dimension text side: Left = 1, Right = 2, BothSides = 0. Names shared by two faces keep one
-    ''' value (UP/DOWN: face A's order, which face C's branches follow; Left/Right: the form's).</summary>
+    ''' <summary>Y-dimension text side: Left = 1, Right = 2, BothSides = 0.</summary>
     Public Enum HorizontalDimPositionEnum
-        BothSides = 0 : Left = 1 : Right = 2                             ' form, face B (Left, Right, Center)
-        OPPOSE = 0 : DOWN = 1 : UP = 2                                   ' face A; face C (Down, Up, Both)
-        Center = 0 : Both = 0
-        MicroHoles = 0 : OutsideView = 1 : InsideView = 2                ' face D
-        rightMostTopDim = 0 : leftMostBottomDim = 1 : leftMostTopDim = 2 ' face E
-        Xpos_Avoid = 0 : Xpos_Left = 1 : Xpos_Right = 2                  ' face F
+        BothSides = 0 : Left = 1 : Right = 2
     End Enum
 
     Public Enum DimensionTypeEnum
