@@ -80,7 +80,7 @@ Partial Public Class CAutoDimImpl
             ' oOrigin stays in model space for building oOtherEdge and for GetNextPointInBlock.
             ' Its view-space image, oOriginInView, is the reference for every probe and every
             ' placement offset.
-            oOriginInView = DirectCast(DirectCast(oOrigin, IMathPoint).MultiplyTransform(oTransform), SolidWorks.Interop.sldworks.MathPoint)
+            oOriginInView = oOrigin.MultiplyTransform(oTransform)
 
 
             ' This call sets XDir and YDir. YDir becomes the Y of the direction probe point below,
@@ -96,25 +96,25 @@ Partial Public Class CAutoDimImpl
             oTPt1 = SWMathUtil.CreatePoint((dPoint))
             ' Multiplying by oTransform.Inverse() converts view space to model space, the frame of
             ' oOrigin and vBoundingBoxForManifold.
-            oTPt1 = DirectCast(DirectCast(oTPt1, IMathPoint).MultiplyTransform(oTransform.Inverse()), SolidWorks.Interop.sldworks.MathPoint)
+            oTPt1 = oTPt1.MultiplyTransform(oTransform.Inverse())
 
             dPoint(0) = 0.0#
             dPoint(1) = 0.0#
             dPoint(2) = 0.0#
             oTPt2 = SWMathUtil.CreatePoint((dPoint))
-            oTPt2 = DirectCast(DirectCast(oTPt2, IMathPoint).MultiplyTransform(oTransform.Inverse()), SolidWorks.Interop.sldworks.MathPoint)
+            oTPt2 = oTPt2.MultiplyTransform(oTransform.Inverse())
             ' The last argument is element 12 of the transform's array data, the scale slot of a
             ' SolidWorks MathTransform. The returned model point is used below as the far end of
             ' the block along the probed direction.
-            oNextPtInView = GetNextPointInBlock(oTPt1, oTPt2, oOrigin, vBoundingBoxForManifold, DirectCast(oTransform, IMathTransform).ArrayData(12))
+            oNextPtInView = GetNextPointInBlock(oTPt1, oTPt2, oOrigin, vBoundingBoxForManifold, oTransform.ArrayData(12))
             ' Mapped back through oTransform, so oNextPtInView and oOriginInView share the view
             ' frame and can be subtracted.
-            oNextPtInView = DirectCast(DirectCast(oNextPtInView, IMathPoint).MultiplyTransform(oTransform), SolidWorks.Interop.sldworks.MathPoint)
+            oNextPtInView = oNextPtInView.MultiplyTransform(oTransform)
 
             ' dimIncre is one hundredth of the signed block span along view Y. Example: origin Y
             ' 0.10 and far Y 0.20 give 0.001, so index 99 probes at 0.199 and index 4 at 0.104. A
             ' far Y of 0.00 gives -0.001, and the probes then run downward.
-            dimIncre = ((DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - (DirectCast(oOriginInView, IMathPoint).ArrayData(1))) / 100
+            dimIncre = ((oNextPtInView.ArrayData(1)) - (oOriginInView.ArrayData(1))) / 100
 
 
             '=====================================================================================================================================
@@ -129,8 +129,8 @@ Partial Public Class CAutoDimImpl
                 ' three-element array.
                 dotherEdgeData = Nothing
                 ReDim Preserve dotherEdgeData(3 - 1)
-                dotherEdgeData(1) = (DirectCast(oOrigin, IMathPoint).ArrayData(1))
-                dotherEdgeData(2) = (DirectCast(oOrigin, IMathPoint).ArrayData(2))
+                dotherEdgeData(1) = (oOrigin.ArrayData(1))
+                dotherEdgeData(2) = (oOrigin.ArrayData(2))
                 ' Origin codes "1", "4", "5" and "8" take bounding-box entry 3 as the X
                 ' coordinate. Every other code takes entry 0.
                 If ((strOrigin = "1") Or (strOrigin = "4") Or (strOrigin = "5") Or (strOrigin = "8")) Then
@@ -149,8 +149,8 @@ Partial Public Class CAutoDimImpl
                 ' Same fresh-array reset, now keeping the origin's X and Y and moving only Z.
                 dotherEdgeData = Nothing
                 ReDim Preserve dotherEdgeData(3 - 1)
-                dotherEdgeData(1) = (DirectCast(oOrigin, IMathPoint).ArrayData(1))
-                dotherEdgeData(0) = (DirectCast(oOrigin, IMathPoint).ArrayData(0))
+                dotherEdgeData(1) = (oOrigin.ArrayData(1))
+                dotherEdgeData(0) = (oOrigin.ArrayData(0))
 
                 ' Codes "1", "2", "5" and "6" take bounding-box entry 2 as the Z coordinate. Other
                 ' codes take entry 5.
@@ -171,7 +171,7 @@ Partial Public Class CAutoDimImpl
             ' The far-face point is mapped into view space. In this pass only its view X is used,
             ' as the probe line and placement X for the length and width edges.
             oOtherEdge = SWMathUtil.CreatePoint((dotherEdgeData))
-            oOtherEdge = DirectCast(DirectCast(oOtherEdge, IMathPoint).MultiplyTransform(oTransform), SolidWorks.Interop.sldworks.MathPoint)
+            oOtherEdge = oOtherEdge.MultiplyTransform(oTransform)
 
 
             DrawingDocumentObj.ActivateView(oDrgView.Name)
@@ -179,12 +179,12 @@ Partial Public Class CAutoDimImpl
             index = 4
             ' Graphics updating is switched on just long enough to zoom to the full view outline
             ' and redraw, so the whole block is on screen for the edge probes.
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
+            DrawingDocumentObj.GraphicsRedraw2()
             ' Updating stays off from here, so the view does not repaint while the probes change
             ' the selection.
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
 
             'Centre of the view outline, used to zoom in for precise selection of entities
             Yordinate = (vOutLine(0) + vOutLine(2)) / 2
@@ -197,7 +197,7 @@ Partial Public Class CAutoDimImpl
             Do While (((boolstat = False) And (index > 3)))
                 ' Append is False, so this edge replaces any earlier selection and becomes the
                 ' first selected entity that the cavity points are appended to.
-                boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOriginInView, IMathPoint).ArrayData(0), (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(2), False, 0, Nothing, 0)
+                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0), (oOriginInView.ArrayData(1)) + (index * dimIncre), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
                 index = index - 1
             Loop
 
@@ -224,7 +224,7 @@ Partial Public Class CAutoDimImpl
                 For i = 1 To oCavityListOnFace.getCount()
                     ' minOrd and maxOrd start at this cavity's view Y and widen over the following
                     ' cavities with the same view X. The sort by X makes such cavities contiguous.
-                    minOrd = (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1))
+                    minOrd = (oCavityListOnFace.getCenterPoint(i).ArrayData(1))
                     maxOrd = minOrd
                     j = i + 1
                     SameCoord = True
@@ -232,12 +232,12 @@ Partial Public Class CAutoDimImpl
                         Do While (((j <= oCavityListOnFace.getCount()) And (SameCoord = True)))
                             ' Columns are matched by IsTendsToZero on the X difference, not by
                             ' exact equality.
-                            If oUtility.IsTendsToZero(DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0) - DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(0)) Then
-                                If (minOrd > (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(1))) Then
-                                    minOrd = (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(1))
+                            If oUtility.IsTendsToZero(oCavityListOnFace.getCenterPoint(i).ArrayData(0) - oCavityListOnFace.getCenterPoint(j).ArrayData(0)) Then
+                                If (minOrd > (oCavityListOnFace.getCenterPoint(j).ArrayData(1))) Then
+                                    minOrd = (oCavityListOnFace.getCenterPoint(j).ArrayData(1))
                                 End If
-                                If (maxOrd < (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(1))) Then
-                                    maxOrd = (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(1))
+                                If (maxOrd < (oCavityListOnFace.getCenterPoint(j).ArrayData(1))) Then
+                                    maxOrd = (oCavityListOnFace.getCenterPoint(j).ArrayData(1))
                                 End If
                                 ' j advances only while X still matches. The first mismatch ends
                                 ' the scan with j at the first cavity of the next column, or at
@@ -249,18 +249,18 @@ Partial Public Class CAutoDimImpl
                         Loop
                     End If
 
-                    LocX = (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0))
+                    LocX = (oCavityListOnFace.getCenterPoint(i).ArrayData(0))
                     ' Top places the text DIMSHIFTVALUE above oNextPtInView when YDir is positive
                     ' and above oOriginInView otherwise, always offset in +Y.
                     If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
 
                         If (YDir > 0) Then
 
-                            LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                            LocY = (oNextPtInView.ArrayData(1)) + DIMSHIFTVALUE
 
                         Else
 
-                            LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                            LocY = (oOriginInView.ArrayData(1)) + DIMSHIFTVALUE
 
 
                         End If
@@ -272,7 +272,7 @@ Partial Public Class CAutoDimImpl
                             If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
                                 ' Top selects the group's point at minOrd, using the first cavity's
                                 ' X and Z, with Append True so it joins the edge already selected.
-                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), minOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), minOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
                                     ' A failed selection records only the name of cavity i, the
                                     ' first of its group.
@@ -282,7 +282,7 @@ Partial Public Class CAutoDimImpl
                                 ' whether or not that selection succeeded. Later groups only add
                                 ' their points to the selection.
                                 If (firstTime) Then
-                                    LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                    LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                     ' Type code 3 is used for every ordinate in this vertical
                                     ' pass. The horizontal pass uses 2.
                                     If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
@@ -293,12 +293,12 @@ Partial Public Class CAutoDimImpl
                         Else 'Display for all cavities (DimAllCavity holds true)
                             ' DimAllCavity drops the flag check, so every column group gets its
                             ' point selected, still once per group.
-                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), minOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), minOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                             If boolstat = False Then
                                 AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                             End If
                             If (firstTime) Then
-                                LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                 If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                 End If
                                 firstTime = False
@@ -312,10 +312,10 @@ Partial Public Class CAutoDimImpl
                         ' point at maxOrd is selected instead of minOrd.
                         If YDir > 0 Then 'Manifold view can show face up or down.
 
-                            LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE 'Dimension below manifold view with face up
+                            LocY = (oOriginInView.ArrayData(1)) - DIMSHIFTVALUE 'Dimension below manifold view with face up
                         Else
 
-                            LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE 'Dimension below manifold view with face down
+                            LocY = (oNextPtInView.ArrayData(1)) - DIMSHIFTVALUE 'Dimension below manifold view with face down
 
                         End If
 
@@ -323,24 +323,24 @@ Partial Public Class CAutoDimImpl
                             If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
                                 ' Same selection, missing-cavity and first-dimension steps as Top,
                                 ' but at maxOrd.
-                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), maxOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), maxOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
                                     AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                 End If
                                 If (firstTime) Then
-                                    LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                    LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                     If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                     End If
                                     firstTime = False
                                 End If
                             End If
                         Else 'Display for all cavity (DimAllCavity holds true)
-                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), maxOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), maxOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                             If boolstat = False Then
                                 AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                             End If
                             If (firstTime) Then
-                                LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                 If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                 End If
                                 firstTime = False
@@ -358,28 +358,28 @@ Partial Public Class CAutoDimImpl
                             ' 0.15 compares 0.02 with 0.05 and is dimensioned here. A group
                             ' spanning 0.17 to 0.18 compares 0.07 with 0.02 and is queued. Equal
                             ' distances also queue, because the test is strict.
-                            If (Math.Abs(minOrd - (DirectCast(oOriginInView, IMathPoint).ArrayData(1))) < Math.Abs(maxOrd - (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)))) Then
-                                LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                            If (Math.Abs(minOrd - (oOriginInView.ArrayData(1))) < Math.Abs(maxOrd - (oNextPtInView.ArrayData(1)))) Then
+                                LocY = (oOriginInView.ArrayData(1)) - DIMSHIFTVALUE
                                 If DrawingSetting.DimAllCavity = False Then 'Dimension only when single dimension displayed per site specification
                                     If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
-                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), maxOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), maxOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                         If boolstat = False Then
                                             AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                         End If
                                         If (firstTime) Then
-                                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                            LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                             If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                             End If
                                             firstTime = False
                                         End If
                                     End If
                                 Else 'Display for all cavity (DimAllCavity holds true)
-                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), maxOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), maxOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                     If boolstat = False Then
                                         AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                     End If
                                     If (firstTime) Then
-                                        LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                        LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                         If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                         End If
                                         firstTime = False
@@ -390,9 +390,9 @@ Partial Public Class CAutoDimImpl
                                 ' Y. It is queued only under the same flag-or-DimAllCavity filter
                                 ' used for groups dimensioned now.
                                 ReDim Preserve oCoordOfPtForOtherSide(3 - 1)
-                                oCoordOfPtForOtherSide(0) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0)
+                                oCoordOfPtForOtherSide(0) = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
                                 oCoordOfPtForOtherSide(1) = minOrd
-                                oCoordOfPtForOtherSide(2) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2)
+                                oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                 ' The key "Index-n" uses the count just after Add, so n equals the
                                 ' point's 1-based position in oPtsOnOtherSide. The later round
@@ -407,39 +407,39 @@ Partial Public Class CAutoDimImpl
                             ' With YDir not positive the roles swap. A group nearer the far point
                             ' is queued at maxOrd, and the rest are dimensioned now, above the
                             ' origin, from their minOrd point.
-                            If (Math.Abs(minOrd - (DirectCast(oNextPtInView, IMathPoint).ArrayData(1))) < Math.Abs(maxOrd - (DirectCast(oOriginInView, IMathPoint).ArrayData(1)))) Then
+                            If (Math.Abs(minOrd - (oNextPtInView.ArrayData(1))) < Math.Abs(maxOrd - (oOriginInView.ArrayData(1)))) Then
                                 If (DrawingSetting.DimAllCavity Or oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then 'Dimension is on other side of manifold view
                                     ReDim Preserve oCoordOfPtForOtherSide(3 - 1)
-                                    oCoordOfPtForOtherSide(0) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0)
+                                    oCoordOfPtForOtherSide(0) = oCavityListOnFace.getCenterPoint(i).ArrayData(0)
                                     oCoordOfPtForOtherSide(1) = maxOrd
-                                    oCoordOfPtForOtherSide(2) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2)
+                                    oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                     oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
                                 ' LocY sits DIMSHIFTVALUE above the origin's view Y.
-                                LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                LocY = (oOriginInView.ArrayData(1)) + DIMSHIFTVALUE
                                 If DrawingSetting.DimAllCavity = False Then 'Dimension only when single dimension displayed per site specification
                                     If oCavityListOnFace.getIsDimensionedFromThisCav(i) Then
-                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), minOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), minOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                         If boolstat = False Then
                                             AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                         End If
                                         If (firstTime) Then
-                                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                            LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                             If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                             End If
                                             firstTime = False
                                         End If
                                     End If
                                 Else 'Display for all cavity (DimAllCavity holds true)
-                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0), minOrd, DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", oCavityListOnFace.getCenterPoint(i).ArrayData(0), minOrd, oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                     If boolstat = False Then
                                         AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                     End If
                                     If (firstTime) Then
-                                        LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127 'Offset from end of manifold block
+                                        LocX = (oOriginInView.ArrayData(0)) - 0.0127 'Offset from end of manifold block
                                         If (oModelDocExtension.AddOrdinateDimension(3, LocX, LocY, 0.0#) = 0) Then
                                         End If
                                         firstTime = False
@@ -465,15 +465,15 @@ Partial Public Class CAutoDimImpl
                         If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) = True) Then
                             boolstat = False
                             index = 4
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                            DrawingDocumentObj.GraphicsRedraw2()
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                             ' This probe runs from index 4 up to 99 along view Y at oOtherEdge's
                             ' view X, the far face. It appends the edge to the current selection
                             ' instead of replacing it.
                             Do While ((boolstat = False) And (index < 100))
-                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOtherEdge, IMathPoint).ArrayData(0), (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), (oOriginInView.ArrayData(1)) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                                 index = index + 1
                             Loop
 
@@ -490,21 +490,21 @@ Partial Public Class CAutoDimImpl
 
                                     If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                         If YDir > 0 Then 'Manifold view can show face up or down.
-                                            LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                            LocY = (oNextPtInView.ArrayData(1)) + DIMSHIFTVALUE
                                         Else
 
-                                            LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                            LocY = (oOriginInView.ArrayData(1)) + DIMSHIFTVALUE
                                         End If
-                                        If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                         End If
                                     Else
                                         If YDir > 0 Then 'Manifold view can show face up or down.
-                                            LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                            LocY = (oOriginInView.ArrayData(1)) - DIMSHIFTVALUE
                                         Else
 
-                                            LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                            LocY = (oNextPtInView.ArrayData(1)) - DIMSHIFTVALUE
                                         End If
-                                        If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                         End If
                                     End If
                                     firstTime = False
@@ -524,13 +524,13 @@ Partial Public Class CAutoDimImpl
                         If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = True) Then
                             boolstat = False
                             index = 4
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                            DrawingDocumentObj.GraphicsRedraw2()
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                             ' Appending probe along view Y at the far face's X, up to index 99.
                             Do While ((boolstat = False) And (index < 100))
-                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOtherEdge, IMathPoint).ArrayData(0), (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), (oOriginInView.ArrayData(1)) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                                 index = index + 1
                             Loop
                             If boolstat = True Then
@@ -540,21 +540,21 @@ Partial Public Class CAutoDimImpl
                                 If (firstTime) Then
                                     If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                         If YDir > 0 Then 'Manifold view can show face up or down.
-                                            LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                            LocY = (oNextPtInView.ArrayData(1)) + DIMSHIFTVALUE
                                         Else
 
-                                            LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                            LocY = (oOriginInView.ArrayData(1)) + DIMSHIFTVALUE
                                         End If
-                                        If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                         End If
                                     Else
                                         If YDir > 0 Then 'Manifold view can show face up or down.
-                                            LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                            LocY = (oOriginInView.ArrayData(1)) - DIMSHIFTVALUE
                                         Else
 
-                                            LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                            LocY = (oNextPtInView.ArrayData(1)) - DIMSHIFTVALUE
                                         End If
-                                        If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                         End If
                                     End If
                                     firstTime = False
@@ -585,7 +585,7 @@ Partial Public Class CAutoDimImpl
 
                 ' Recomputed from the same oOriginInView and oNextPtInView, so the value matches
                 ' the first round's.
-                dimIncre = ((DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - (DirectCast(oOriginInView, IMathPoint).ArrayData(1))) / 100
+                dimIncre = ((oNextPtInView.ArrayData(1)) - (oOriginInView.ArrayData(1))) / 100
 
                 '=====================================================================================================================================
                 ' select edge in manifold block along its y dir
@@ -593,15 +593,15 @@ Partial Public Class CAutoDimImpl
 
                 boolstat = False
                 index = 4
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                DrawingDocumentObj.GraphicsRedraw2()
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                 index = 99
                 ' Same downward edge probe with Append False, which drops everything selected in
                 ' the first round.
                 Do While ((boolstat = False) And (index > 3))
-                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOriginInView, IMathPoint).ArrayData(0), (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(2), False, 0, Nothing, 0)
+                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0), (oOriginInView.ArrayData(1)) + (index * dimIncre), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
                     index = index - 1
                 Loop
                 If boolstat Then
@@ -630,10 +630,10 @@ Partial Public Class CAutoDimImpl
                             ' BothSides groups were placed. X is again 0.0127 less than the origin's
                             ' view X.
                             If YDir > 0 Then 'Manifold view can show face up or down.
-                                If (oModelDocExtension.AddOrdinateDimension(3, ((DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127), ((DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE), 0.0#) = 0) Then
+                                If (oModelDocExtension.AddOrdinateDimension(3, ((oOriginInView.ArrayData(0)) - 0.0127), ((oNextPtInView.ArrayData(1)) + DIMSHIFTVALUE), 0.0#) = 0) Then
                                 End If
                             Else
-                                If (oModelDocExtension.AddOrdinateDimension(3, ((DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - 0.0127), ((DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE), 0.0#) = 0) Then
+                                If (oModelDocExtension.AddOrdinateDimension(3, ((oOriginInView.ArrayData(0)) - 0.0127), ((oNextPtInView.ArrayData(1)) - DIMSHIFTVALUE), 0.0#) = 0) Then
                                 End If
                             End If
                             firstTime = False
@@ -648,14 +648,14 @@ Partial Public Class CAutoDimImpl
                     If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) = True) Then
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         ' Probes upward along view Y at the far face's X and appends the edge to
                         ' whatever this round has selected.
                         Do While ((boolstat = False) And (index < 100))
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOtherEdge, IMathPoint).ArrayData(0), (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), (oOriginInView.ArrayData(1)) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
                         Loop
                         If boolstat Then
@@ -666,19 +666,19 @@ Partial Public Class CAutoDimImpl
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                     If YDir > 0 Then
-                                        LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                        LocY = (oNextPtInView.ArrayData(1)) + DIMSHIFTVALUE
                                     Else
-                                        LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                        LocY = (oOriginInView.ArrayData(1)) + DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                     End If
                                 Else
                                     If YDir > 0 Then
-                                        LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                        LocY = (oOriginInView.ArrayData(1)) - DIMSHIFTVALUE
                                     Else
-                                        LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                        LocY = (oNextPtInView.ArrayData(1)) - DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                     End If
                                 End If
                                 firstTime = False
@@ -693,12 +693,12 @@ Partial Public Class CAutoDimImpl
                     If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = True) Then
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While ((boolstat = False) And (index < 100))
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOtherEdge, IMathPoint).ArrayData(0), (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), (oOriginInView.ArrayData(1)) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
                         Loop
                         If boolstat Then
@@ -707,19 +707,19 @@ Partial Public Class CAutoDimImpl
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
                                     If YDir > 0 Then
-                                        LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                        LocY = (oNextPtInView.ArrayData(1)) + DIMSHIFTVALUE
                                     Else
-                                        LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) + DIMSHIFTVALUE
+                                        LocY = (oOriginInView.ArrayData(1)) + DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                     End If
                                 Else
                                     If YDir > 0 Then
-                                        LocY = (DirectCast(oOriginInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                        LocY = (oOriginInView.ArrayData(1)) - DIMSHIFTVALUE
                                     Else
-                                        LocY = (DirectCast(oNextPtInView, IMathPoint).ArrayData(1)) - DIMSHIFTVALUE
+                                        LocY = (oNextPtInView.ArrayData(1)) - DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(3, (DirectCast(oOtherEdge, IMathPoint).ArrayData(0)), LocY, 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(3, (oOtherEdge.ArrayData(0)), LocY, 0.0#) = 0) Then
                                     End If
                                 End If
                                 firstTime = False
@@ -751,19 +751,19 @@ Partial Public Class CAutoDimImpl
             dPoint(1) = 0.0#
             dPoint(2) = 0.0#
             oTPt1 = SWMathUtil.CreatePoint((dPoint))
-            oTPt1 = DirectCast(DirectCast(oTPt1, IMathPoint).MultiplyTransform(oTransform.Inverse()), SolidWorks.Interop.sldworks.MathPoint)
+            oTPt1 = oTPt1.MultiplyTransform(oTransform.Inverse())
 
             dPoint(0) = 0.0#
             dPoint(1) = 0.0#
             dPoint(2) = 0.0#
             oTPt2 = SWMathUtil.CreatePoint((dPoint))
-            oTPt2 = DirectCast(DirectCast(oTPt2, IMathPoint).MultiplyTransform(oTransform.Inverse()), SolidWorks.Interop.sldworks.MathPoint)
+            oTPt2 = oTPt2.MultiplyTransform(oTransform.Inverse())
             ' Same scale argument and model-to-view round trip as in the vertical pass.
-            oNextPtInView = GetNextPointInBlock(oTPt1, oTPt2, oOrigin, vBoundingBoxForManifold, DirectCast(oTransform, IMathTransform).ArrayData(12))
-            oNextPtInView = DirectCast(DirectCast(oNextPtInView, IMathPoint).MultiplyTransform(oTransform), SolidWorks.Interop.sldworks.MathPoint)
+            oNextPtInView = GetNextPointInBlock(oTPt1, oTPt2, oOrigin, vBoundingBoxForManifold, oTransform.ArrayData(12))
+            oNextPtInView = oNextPtInView.MultiplyTransform(oTransform)
             ' Signed step along view X. Example: origin X 0.30 and far X 0.18 give -0.0012, so
             ' index 99 probes at 0.1812.
-            dimIncre = ((DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) - (DirectCast(oOriginInView, IMathPoint).ArrayData(0))) / 100
+            dimIncre = ((oNextPtInView.ArrayData(0)) - (oOriginInView.ArrayData(0))) / 100
 
             '=====================================================================================================================================
             ' select edge in manifold block along its x dir
@@ -775,8 +775,8 @@ Partial Public Class CAutoDimImpl
                 ' along view X, and X moves otherwise.
                 dotherEdgeData = Nothing
                 ReDim Preserve dotherEdgeData(3 - 1)
-                dotherEdgeData(1) = (DirectCast(oOrigin, IMathPoint).ArrayData(1))
-                dotherEdgeData(0) = (DirectCast(oOrigin, IMathPoint).ArrayData(0))
+                dotherEdgeData(1) = (oOrigin.ArrayData(1))
+                dotherEdgeData(0) = (oOrigin.ArrayData(0))
                 ' Same Z choice by origin code as in the vertical pass: codes "1", "2", "5" and
                 ' "6" take entry 2, the rest entry 5.
                 If ((strOrigin = "1") Or (strOrigin = "2") Or (strOrigin = "5") Or (strOrigin = "6")) Then
@@ -794,8 +794,8 @@ Partial Public Class CAutoDimImpl
 
                 dotherEdgeData = Nothing
                 ReDim Preserve dotherEdgeData(3 - 1)
-                dotherEdgeData(1) = (DirectCast(oOrigin, IMathPoint).ArrayData(1))
-                dotherEdgeData(2) = (DirectCast(oOrigin, IMathPoint).ArrayData(2))
+                dotherEdgeData(1) = (oOrigin.ArrayData(1))
+                dotherEdgeData(2) = (oOrigin.ArrayData(2))
                 ' Same X choice by origin code: codes "1", "4", "5" and "8" take entry 3, the rest
                 ' entry 0.
                 If ((strOrigin = "1") Or (strOrigin = "4") Or (strOrigin = "5") Or (strOrigin = "8")) Then
@@ -814,19 +814,19 @@ Partial Public Class CAutoDimImpl
             ' In the horizontal pass only this point's view Y is used, as the probe line and
             ' placement Y for the length and width edges.
             oOtherEdge = SWMathUtil.CreatePoint((dotherEdgeData))
-            oOtherEdge = DirectCast(DirectCast(oOtherEdge, IMathPoint).MultiplyTransform(oTransform), SolidWorks.Interop.sldworks.MathPoint)
+            oOtherEdge = oOtherEdge.MultiplyTransform(oTransform)
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             boolstat = False
             index = 4
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+            DrawingDocumentObj.GraphicsRedraw2()
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
             ' Edge probe along view X from index 99 down to 4 at the origin's view Y, replacing
             ' the selection.
             index = 99
             Do While ((boolstat = False) And (index > 3))
-                boolstat = oModelDocExtension.SelectByID2("", "EDGE", (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(1), DirectCast(oOriginInView, IMathPoint).ArrayData(2), False, 0, Nothing, 0)
+                boolstat = oModelDocExtension.SelectByID2("", "EDGE", (oOriginInView.ArrayData(0)) + (index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
                 index = index - 1
             Loop
             If boolstat Then
@@ -848,19 +848,19 @@ Partial Public Class CAutoDimImpl
                 ' Same grouping with the axes swapped. Consecutive cavities sharing view Y form
                 ' one row, and minOrd and maxOrd track its smallest and largest view X.
                 For i = 1 To oCavityListOnFace.getCount()
-                    minOrd = (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(0))
+                    minOrd = (oCavityListOnFace.getCenterPoint(i).ArrayData(0))
                     maxOrd = minOrd
                     j = i + 1
                     SameCoord = True
                     If (j <= oCavityListOnFace.getCount()) Then
                         Do While ((j <= oCavityListOnFace.getCount()) And (SameCoord = True))
                             ' Rows are matched by IsTendsToZero on the Y difference.
-                            If oUtility.IsTendsToZero(DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1) - DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(1)) Then
-                                If (minOrd > (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(0))) Then
-                                    minOrd = (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(0))
+                            If oUtility.IsTendsToZero(oCavityListOnFace.getCenterPoint(i).ArrayData(1) - oCavityListOnFace.getCenterPoint(j).ArrayData(1)) Then
+                                If (minOrd > (oCavityListOnFace.getCenterPoint(j).ArrayData(0))) Then
+                                    minOrd = (oCavityListOnFace.getCenterPoint(j).ArrayData(0))
                                 End If
-                                If (maxOrd < (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(0))) Then
-                                    maxOrd = (DirectCast(oCavityListOnFace.getCenterPoint(j), IMathPoint).ArrayData(0))
+                                If (maxOrd < (oCavityListOnFace.getCenterPoint(j).ArrayData(0))) Then
+                                    maxOrd = (oCavityListOnFace.getCenterPoint(j).ArrayData(0))
                                 End If
                                 j = j + 1
                             Else
@@ -870,22 +870,22 @@ Partial Public Class CAutoDimImpl
                     End If
 
                     ' The row's view Y is the placement Y for this pass's dimension.
-                    LocY = (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1))
+                    LocY = (oCavityListOnFace.getCenterPoint(i).ArrayData(1))
                     ' Left places the text DIMSHIFTVALUE below the origin's view X when XDir is
                     ' positive, and below the far point's otherwise. It selects the row's point at
                     ' maxOrd.
                     If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                         If XDir > 0 Then
-                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                            LocX = (oOriginInView.ArrayData(0)) - DIMSHIFTVALUE
                         Else
 
-                            LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                            LocX = (oNextPtInView.ArrayData(0)) - DIMSHIFTVALUE
                         End If
                         If (DrawingSetting.DimAllCavity = False) Then
                             If (oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then
                                 ' Selects at maxOrd on the row's Y and Z with Append True. A
                                 ' failure lists the row's first cavity.
-                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
                                     AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                 End If
@@ -898,7 +898,7 @@ Partial Public Class CAutoDimImpl
                                 End If
                             End If
                         Else 'Display for all cavities
-                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                             If boolstat = False Then
                                 AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                             End If
@@ -912,16 +912,16 @@ Partial Public Class CAutoDimImpl
                         ' Right offsets the text DIMSHIFTVALUE in +X past the far point when XDir is
                         ' positive, and past the origin otherwise.
                         If XDir > 0 Then
-                            LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                            LocX = (oNextPtInView.ArrayData(0)) + DIMSHIFTVALUE
                         Else
 
-                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                            LocX = (oOriginInView.ArrayData(0)) + DIMSHIFTVALUE
 
                         End If
                         If (DrawingSetting.DimAllCavity = False) Then
                             If (oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then
                                 ' Right selects the row's point at minOrd.
-                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                 If boolstat = False Then
                                     AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                 End If
@@ -932,7 +932,7 @@ Partial Public Class CAutoDimImpl
                                 End If
                             End If
                         Else 'Display for all cavities
-                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                             If boolstat = False Then
                                 AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                             End If
@@ -952,11 +952,11 @@ Partial Public Class CAutoDimImpl
                             ' Example with origin X 0.10 and far X 0.30: a row from 0.12 to 0.20
                             ' compares 0.02 with 0.10 and is dimensioned now. A row from 0.25 to
                             ' 0.28 compares 0.15 with 0.02 and is queued.
-                            If Math.Abs(minOrd - (DirectCast(oOriginInView, IMathPoint).ArrayData(0))) < Math.Abs(maxOrd - DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) Then
-                                LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData((0))) - DIMSHIFTVALUE
+                            If Math.Abs(minOrd - (oOriginInView.ArrayData(0))) < Math.Abs(maxOrd - oNextPtInView.ArrayData(0)) Then
+                                LocX = (oOriginInView.ArrayData((0))) - DIMSHIFTVALUE
                                 If (DrawingSetting.DimAllCavity = False) Then
                                     If (oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then
-                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                         If boolstat = False Then
                                             AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                         End If
@@ -967,7 +967,7 @@ Partial Public Class CAutoDimImpl
                                         End If
                                     End If
                                 Else 'Display for all cavities
-                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", maxOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                     If boolstat = False Then
                                         AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                     End If
@@ -982,8 +982,8 @@ Partial Public Class CAutoDimImpl
                                 ' key and its reset to Nothing follow the vertical pass.
                                 ReDim Preserve oCoordOfPtForOtherSide(3 - 1)
                                 oCoordOfPtForOtherSide(0) = minOrd
-                                oCoordOfPtForOtherSide(1) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)
-                                oCoordOfPtForOtherSide(2) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2)
+                                oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
+                                oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                 oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                 oCoordOfPtForOtherSide = Nothing
@@ -993,22 +993,22 @@ Partial Public Class CAutoDimImpl
                             ' With XDir not positive, rows nearer the far point are queued at
                             ' maxOrd, and the rest are dimensioned now, at origin X plus
                             ' DIMSHIFTVALUE, from their minOrd point.
-                            If Math.Abs(minOrd - (DirectCast(oNextPtInView, IMathPoint).ArrayData(0))) < Math.Abs(maxOrd - (DirectCast(oOriginInView, IMathPoint).ArrayData(0))) Then
+                            If Math.Abs(minOrd - (oNextPtInView.ArrayData(0))) < Math.Abs(maxOrd - (oOriginInView.ArrayData(0))) Then
                                 If (DrawingSetting.DimAllCavity Or oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then
                                     ReDim Preserve oCoordOfPtForOtherSide(3 - 1)
                                     oCoordOfPtForOtherSide(0) = maxOrd
-                                    oCoordOfPtForOtherSide(1) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)
-                                    oCoordOfPtForOtherSide(2) = DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2)
+                                    oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
+                                    oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                     oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
                                 ' Placement X sits DIMSHIFTVALUE past the origin in +X.
-                                LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData((0))) + DIMSHIFTVALUE
+                                LocX = (oOriginInView.ArrayData((0))) + DIMSHIFTVALUE
                                 If (DrawingSetting.DimAllCavity = False) Then
                                     If (oCavityListOnFace.getIsDimensionedFromThisCav(i)) Then
-                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                        boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                         If boolstat = False Then
                                             AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                         End If
@@ -1019,7 +1019,7 @@ Partial Public Class CAutoDimImpl
                                         End If
                                     End If
                                 Else 'Display for all cavities
-                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(1)), DirectCast(oCavityListOnFace.getCenterPoint(i), IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                    boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", minOrd, (oCavityListOnFace.getCenterPoint(i).ArrayData(1)), oCavityListOnFace.getCenterPoint(i).ArrayData(2), True, 0, Nothing, 0)
                                     If boolstat = False Then
                                         AddCavityToList(missingCavityCollectionA, oCavityListOnFace.getCavityName(i))
                                     End If
@@ -1046,15 +1046,15 @@ Partial Public Class CAutoDimImpl
                         If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) = False) Then
                             boolstat = False
                             index = 4
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                            DrawingDocumentObj.GraphicsRedraw2()
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                             Do While ((boolstat = False) And (index < 100))
                                 ' Probes from index 4 upward along view X on the far face's Y line
                                 ' and appends the edge. If all 96 probes miss,
                                 ' BlockLengthDimensioned stays False.
-                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOriginInView, IMathPoint).ArrayData(0) + (index * dimIncre), (DirectCast(oOtherEdge, IMathPoint).ArrayData(1)), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), (oOtherEdge.ArrayData(1)), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                                 index = index + 1
                             Loop
                             If boolstat = True Then
@@ -1066,22 +1066,22 @@ Partial Public Class CAutoDimImpl
                                 If (firstTime) Then
                                     If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                         If XDir > 0 Then
-                                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                            LocX = (oOriginInView.ArrayData(0)) - DIMSHIFTVALUE
                                         Else
 
-                                            LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                            LocX = (oNextPtInView.ArrayData(0)) - DIMSHIFTVALUE
                                         End If
-                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                         End If
                                     Else
                                         If XDir > 0 Then
-                                            LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                            LocX = (oNextPtInView.ArrayData(0)) + DIMSHIFTVALUE
                                         Else
 
-                                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                            LocX = (oOriginInView.ArrayData(0)) + DIMSHIFTVALUE
                                         End If
 
-                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                         End If
 
 
@@ -1103,12 +1103,12 @@ Partial Public Class CAutoDimImpl
                         If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = False) Then
                             boolstat = False
                             index = 4
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                            DrawingDocumentObj.GraphicsRedraw2()
+                            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                             Do While ((boolstat = False) And (index < 100))
-                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOriginInView, IMathPoint).ArrayData(0) + (index * dimIncre), (DirectCast(oOtherEdge, IMathPoint).ArrayData(1)), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), (oOtherEdge.ArrayData(1)), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                                 index = index + 1
                             Loop
                             If boolstat = True Then
@@ -1117,22 +1117,22 @@ Partial Public Class CAutoDimImpl
                                 If (firstTime) Then
                                     If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                         If XDir > 0 Then
-                                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                            LocX = (oOriginInView.ArrayData(0)) - DIMSHIFTVALUE
                                         Else
 
-                                            LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                            LocX = (oNextPtInView.ArrayData(0)) - DIMSHIFTVALUE
                                         End If
 
-                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                         End If
                                     Else
                                         If XDir > 0 Then
-                                            LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                            LocX = (oNextPtInView.ArrayData(0)) + DIMSHIFTVALUE
                                         Else
 
-                                            LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                            LocX = (oOriginInView.ArrayData(0)) + DIMSHIFTVALUE
                                         End If
-                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                        If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                         End If
 
                                     End If
@@ -1164,15 +1164,15 @@ Partial Public Class CAutoDimImpl
 
                 boolstat = False
                 index = 4
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                DrawingDocumentObj.GraphicsRedraw2()
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                 ' dimIncre still holds this pass's horizontal step, so this probe repeats the
                 ' first horizontal edge search.
                 index = 99
                 Do While ((boolstat = False) And (index > 3))
-                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + (index * dimIncre), DirectCast(oOriginInView, IMathPoint).ArrayData(1), DirectCast(oOriginInView, IMathPoint).ArrayData(2), False, 0, Nothing, 0)
+                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", (oOriginInView.ArrayData(0)) + (index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
                     index = index - 1
                 Loop
                 If boolstat Then
@@ -1199,10 +1199,10 @@ Partial Public Class CAutoDimImpl
                             If XDir > 0 Then
                                 ' With XDir positive the offset is in +X. The else branch offsets
                                 ' DIMSHIFTVALUE in -X.
-                                If (oModelDocExtension.AddOrdinateDimension(2, ((DirectCast(oNextPtInView, IMathPoint).ArrayData(0))) + DIMSHIFTVALUE, ocoord(1), 0.0#) = 0) Then
+                                If (oModelDocExtension.AddOrdinateDimension(2, ((oNextPtInView.ArrayData(0))) + DIMSHIFTVALUE, ocoord(1), 0.0#) = 0) Then
                                 End If
                             Else
-                                If (oModelDocExtension.AddOrdinateDimension(2, ((DirectCast(oNextPtInView, IMathPoint).ArrayData(0))) - DIMSHIFTVALUE, ocoord(1), 0.0#) = 0) Then
+                                If (oModelDocExtension.AddOrdinateDimension(2, ((oNextPtInView.ArrayData(0))) - DIMSHIFTVALUE, ocoord(1), 0.0#) = 0) Then
                                 End If
 
                             End If
@@ -1219,12 +1219,12 @@ Partial Public Class CAutoDimImpl
                     If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) = False) Then
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While ((boolstat = False) And (index < 100))
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOriginInView, IMathPoint).ArrayData(0) + (index * dimIncre), (DirectCast(oOtherEdge, IMathPoint).ArrayData(1)), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), (oOtherEdge.ArrayData(1)), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
                         Loop
                         If boolstat = True Then
@@ -1233,21 +1233,21 @@ Partial Public Class CAutoDimImpl
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                     If XDir > 0 Then
-                                        LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                        LocX = (oOriginInView.ArrayData(0)) - DIMSHIFTVALUE
                                     Else
 
-                                        LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                        LocX = (oNextPtInView.ArrayData(0)) - DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                     End If
                                 Else
                                     If XDir > 0 Then
-                                        LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                        LocX = (oNextPtInView.ArrayData(0)) + DIMSHIFTVALUE
                                     Else
 
-                                        LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                        LocX = (oOriginInView.ArrayData(0)) + DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                     End If
 
                                 End If
@@ -1263,12 +1263,12 @@ Partial Public Class CAutoDimImpl
                     If (IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = False) Then
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While ((boolstat = False) And (index < 100))
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", DirectCast(oOriginInView, IMathPoint).ArrayData(0) + (index * dimIncre), (DirectCast(oOtherEdge, IMathPoint).ArrayData(1)), DirectCast(oOriginInView, IMathPoint).ArrayData(2), True, 0, Nothing, 0)
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), (oOtherEdge.ArrayData(1)), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
                         Loop
                         If boolstat = True Then
@@ -1277,22 +1277,22 @@ Partial Public Class CAutoDimImpl
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
                                     If XDir > 0 Then
-                                        LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                        LocX = (oOriginInView.ArrayData(0)) - DIMSHIFTVALUE
                                     Else
 
-                                        LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) - DIMSHIFTVALUE
+                                        LocX = (oNextPtInView.ArrayData(0)) - DIMSHIFTVALUE
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                     End If
                                 Else
                                     If XDir > 0 Then
-                                        LocX = (DirectCast(oNextPtInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                        LocX = (oNextPtInView.ArrayData(0)) + DIMSHIFTVALUE
                                     Else
 
-                                        LocX = (DirectCast(oOriginInView, IMathPoint).ArrayData(0)) + DIMSHIFTVALUE
+                                        LocX = (oOriginInView.ArrayData(0)) + DIMSHIFTVALUE
 
                                     End If
-                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (DirectCast(oOtherEdge, IMathPoint).ArrayData((1))), 0.0#) = 0) Then
+                                    If (oModelDocExtension.AddOrdinateDimension(2, LocX, (oOtherEdge.ArrayData((1))), 0.0#) = 0) Then
                                     End If
 
                                 End If

@@ -146,14 +146,14 @@ Partial Public Class CAutoDimImpl
             ' Graphics updates are switched on only for the zoom to the whole outline and the
             ' redraw, then switched off again. The same on, zoom, redraw, off sequence comes
             ' before every edge probe below.
-            With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+            With DrawingDocumentObj.ActiveView
                 .EnableGraphicsUpdate = True
             End With
             ' Elements 0 and 1 and elements 2 and 3 of vOutLine serve as opposite corners of the
             ' zoom box, with Z left at 0.
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+            DrawingDocumentObj.GraphicsRedraw2()
+            With DrawingDocumentObj.ActiveView
                 .EnableGraphicsUpdate = False
             End With
             ' Centre of the view outline. Each successful edge probe is followed by a zoom to a
@@ -415,12 +415,12 @@ Partial Public Class CAutoDimImpl
                         BlockLengthDimensioned = True
                         boolstat = False
                         Index = 4
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
                         While boolstat = False And Index < 100
@@ -468,10 +468,10 @@ Partial Public Class CAutoDimImpl
                         BlockWidthDimensioned = True
                         boolstat = False
                         Index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         While boolstat = False And Index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                             Index = Index + 1
@@ -519,10 +519,10 @@ Partial Public Class CAutoDimImpl
                 firstTime = True
                 boolstat = False
                 Index = 4
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                DrawingDocumentObj.GraphicsRedraw2()
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                 While boolstat = False And Index < 100
                     ' Reselects the base edge by the same probe with Append False, replacing
                     ' whatever selection the first chain left behind.
@@ -567,12 +567,12 @@ Partial Public Class CAutoDimImpl
                         BlockLengthDimensioned = True
                         boolstat = False
                         Index = 4
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
                         While boolstat = False And Index < 100
@@ -614,10 +614,10 @@ Partial Public Class CAutoDimImpl
                         BlockWidthDimensioned = True
                         boolstat = False
                         Index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         While boolstat = False And Index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
                             Index = Index + 1
@@ -716,13 +716,13 @@ Partial Public Class CAutoDimImpl
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             boolstat = False
             Index = 4
-            With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+            With DrawingDocumentObj.ActiveView
                 .EnableGraphicsUpdate = True
             End With
 
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+            DrawingDocumentObj.GraphicsRedraw2()
+            With DrawingDocumentObj.ActiveView
                 .EnableGraphicsUpdate = False
             End With
             ' Probes along view X at origin Y with Append False to get the base edge of the Y
@@ -948,12 +948,12 @@ Partial Public Class CAutoDimImpl
                         boolstat = False
                         Index = 4
 
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
                         While boolstat = False And Index < 100
@@ -999,13 +999,13 @@ Partial Public Class CAutoDimImpl
                         BlockWidthDimensioned = True
                         boolstat = False
                         Index = 4
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
 
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
                         While boolstat = False And Index < 100
@@ -1054,10 +1054,10 @@ Partial Public Class CAutoDimImpl
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
                 boolstat = False
                 Index = 4
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                DrawingDocumentObj.GraphicsRedraw2()
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                 While boolstat = False And Index < 100
                     ' Same base-edge probe along view X as at the start of the Y pass.
                     boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
@@ -1117,12 +1117,12 @@ Partial Public Class CAutoDimImpl
                         boolstat = False
                         Index = 4
 
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
                         While boolstat = False And Index < 100
@@ -1167,13 +1167,13 @@ Partial Public Class CAutoDimImpl
                         BlockWidthDimensioned = True
                         boolstat = False
                         Index = 4
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
 
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        With CType(DrawingDocumentObj, ModelDoc2).ActiveView
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
                         While boolstat = False And Index < 100

@@ -148,14 +148,14 @@ Partial Public Class CAutoDimImpl
         boolstat = False
         index = 4
         'Set updates off for the drawing until all the things are done
-        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
         ' Updates are on only while the view zooms to its full outline and redraws; they are then
         ' switched off for the probing, selections and dimensions that follow, and turned back on
         ' only around later zooms to the outline.
         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+        DrawingDocumentObj.GraphicsRedraw2()
+        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
         'The real X, Y co-ordinates of the other edge is (othLeftX, othLeftY). IMP: The oOtherEdge is random based on the increment, so DONT USE IT FOR READING ORDINATE VALUES.
         othLeftX = (vOutLine(0) + vOutLine(2)) / 2
         ' Centre of the view outline; every later close zoom uses a 0.002 square around it.
@@ -442,13 +442,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     ' Probes upward from index 4 to 99 along the vertical line at the other edge
                     ' point's X, adding the first edge hit to the current selection because Append
                     ' is True.
@@ -500,13 +500,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     Do While (Not (boolstat) And (index < 100))
                         'find the edge entity on the orthogobal side of the point. 
                         boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), (oOriginInView.ArrayData(1) + (index * dimIncre)), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
@@ -560,11 +560,11 @@ Partial Public Class CAutoDimImpl
             boolstat = False
             index = 4
 
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+            DrawingDocumentObj.GraphicsRedraw2()
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
             ' Probes Y = origin Y + index × dimIncre from index 100 down to 4, one step further at
             ' each end than the first probe; index 100 lands exactly on the next point's Y,
             ' because dimIncre is a hundredth of that distance.
@@ -627,13 +627,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     ' Same upward probe from index 4 to 99 along the other edge point's X,
                     ' appending the first edge hit.
                     Do While (Not (boolstat) And (index < 100))
@@ -684,13 +684,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     Do While (Not (boolstat) And (index < 100))
                         'find the edge entity on the orthogobal side of the point. 
                         boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), (oOriginInView.ArrayData(1) + (index * dimIncre)), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
@@ -801,11 +801,11 @@ Partial Public Class CAutoDimImpl
         'Loop for finding the center point with the minimum X-ordinate but then the same Y ordinate
         boolstat = False
         index = 4
-        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+        DrawingDocumentObj.GraphicsRedraw2()
+        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
         ' Probes X = origin X + index × dimIncre along the horizontal line through the origin,
         ' from index 100 down to 4, with Append False. Example: origin X 0.05 and next X 0.25 give
         ' dimIncre 0.002, so the probes start at 0.25 and step back to 0.058.
@@ -1049,13 +1049,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     ' Probes rightward from index 4 to 99 of the X steps along the horizontal line
                     ' at the other edge point's Y, appending the first edge hit.
                     Do While (Not (boolstat) And (index < 100))
@@ -1103,13 +1103,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     Do While (Not (boolstat) And (index < 100))
                         'find the edge entity on the orthogobal side of the point. 
                         boolstat = oModelDocExtension.SelectByID2("", "EDGE", (oOriginInView.ArrayData(0) + (index * dimIncre)), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
@@ -1160,11 +1160,11 @@ Partial Public Class CAutoDimImpl
             boolstat = False
             index = 4
 
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+            DrawingDocumentObj.GraphicsRedraw2()
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
             index = 99
             Do While (Not (boolstat) And (index > 3))
                 boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
@@ -1219,13 +1219,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     Do While (Not (boolstat) And (index < 100))
                         'find the edge entity on the orthogobal side of the point. 
                         boolstat = oModelDocExtension.SelectByID2("", "EDGE", (oOriginInView.ArrayData(0) + (index * dimIncre)), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
@@ -1273,13 +1273,13 @@ Partial Public Class CAutoDimImpl
                     boolstat = False
                     index = 4
 
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
 
                     'Statement to zoom into the cavity
 
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     Do While (Not (boolstat) And (index < 100))
                         'find the edge entity on the orthogobal side of the point. 
                         boolstat = oModelDocExtension.SelectByID2("", "EDGE", (oOriginInView.ArrayData(0) + (index * dimIncre)), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)

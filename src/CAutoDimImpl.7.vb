@@ -150,12 +150,12 @@ Partial Public Class CAutoDimImpl
             index = 4
             ' Graphics update is turned on only while the view zooms to the full outline and
             ' redraws. It is turned off again before the probes and dimension inserts that follow.
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
             ' Zooms to the view outline, using vOutLine elements 0 and 1 as one corner and 2 and 3
             ' as the other. Every edge probe in this method is preceded by this same zoom.
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+            DrawingDocumentObj.GraphicsRedraw2()
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
             c = (vOutLine(0) + vOutLine(2)) / 2
             d = (vOutLine(1) + vOutLine(3)) / 2
             Do While Not boolstat And index < 100
@@ -441,10 +441,10 @@ Partial Public Class CAutoDimImpl
                         BlockLengthDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While Not boolstat And index < 100
                             ' Probes from the opposite edge point with the same step and axis as
                             ' the cavity probe. Append True adds the edge to the current selection
@@ -493,10 +493,10 @@ Partial Public Class CAutoDimImpl
                         BlockHeightDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While Not boolstat And index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOtherEdge.ArrayData(1) + (index * dimIncre), oOtherEdge.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
@@ -542,10 +542,10 @@ Partial Public Class CAutoDimImpl
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
                 boolstat = False
                 index = 4
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                DrawingDocumentObj.GraphicsRedraw2()
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                 Do While Not boolstat And index < 100
                     ' Probes for the origin edge again with Append False. This clears what the
                     ' first pass left selected, so the deferred points get a fresh base edge.
@@ -602,10 +602,10 @@ Partial Public Class CAutoDimImpl
                         BlockLengthDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
 
                         Do While Not boolstat And index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOtherEdge.ArrayData(1) + (index * dimIncre), oOtherEdge.ArrayData(2), True, 0, Nothing, 0)
@@ -646,10 +646,10 @@ Partial Public Class CAutoDimImpl
                         BlockHeightDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While Not boolstat And index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOtherEdge.ArrayData(1) + (index * dimIncre), oOtherEdge.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
@@ -749,10 +749,10 @@ Partial Public Class CAutoDimImpl
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             boolstat = False
             index = 4
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-            CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+            DrawingDocumentObj.GraphicsRedraw2()
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
             Do While Not boolstat And index < 100
                 ' Probes for the base edge along view X at the origin's Y. Append False again
                 ' starts a new selection.
@@ -1009,10 +1009,10 @@ Partial Public Class CAutoDimImpl
                         BlockLengthDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
 
                         Do While Not boolstat And index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOtherEdge.ArrayData(2), True, 0, Nothing, 0)
@@ -1057,10 +1057,10 @@ Partial Public Class CAutoDimImpl
                         BlockHeightDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While Not boolstat And index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOtherEdge.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1
@@ -1101,10 +1101,10 @@ Partial Public Class CAutoDimImpl
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
                 boolstat = False
                 index = 4
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                DrawingDocumentObj.GraphicsRedraw2()
+                DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                 Do While Not boolstat And index < 100
                     ' Reselects the origin edge along view X with Append False, so the deferred
                     ' row points start a fresh selection.
@@ -1157,10 +1157,10 @@ Partial Public Class CAutoDimImpl
                         BlockLengthDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
 
 
                         Do While Not boolstat And index < 100
@@ -1208,10 +1208,10 @@ Partial Public Class CAutoDimImpl
                         BlockHeightDimensioned = True
                         boolstat = False
                         index = 4
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                        CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                        CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                        DrawingDocumentObj.GraphicsRedraw2()
+                        DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                         Do While Not boolstat And index < 100
                             boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOtherEdge.ArrayData(2), True, 0, Nothing, 0)
                             index = index + 1

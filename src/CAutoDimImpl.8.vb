@@ -632,10 +632,10 @@ Partial Public Class CAutoDimImpl
                     ' Graphics updates are switched on just long enough to zoom to the view
                     ' outline, given as xmin, ymin, xmax, ymax on the sheet, and redraw, then
                     ' switched off while dimensions are added.
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                     DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
-                    CType(DrawingDocumentObj, ModelDoc2).GraphicsRedraw2()
-                    CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = False
+                    DrawingDocumentObj.GraphicsRedraw2()
+                    DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
                     ' The manifold origin is mapped into this view's space and left in a shared
                     ' field before the face routine runs.
                     oOriginInView = oOrigin.MultiplyTransform(oTransform)
@@ -707,7 +707,7 @@ vNext:
 
             ' Graphics are switched back on and the whole sheet is zoomed to fit before the arrow
             ' style and layer are restored.
-            CType(DrawingDocumentObj, ModelDoc2).ActiveView.EnableGraphicsUpdate = True
+            DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
             DrawingDocumentObj.ViewZoomtofit2()
             If Not oAutoDimensionFormObj Is Nothing Then
                 oAutoDimensionFormObj.LabelStatus2.Text = CStr(100) & " %"
