@@ -153,7 +153,6 @@ Public Module CommonFunctions
     Function GetRoundedOffDia(ByVal input As String) As String
         If IsNumeric(input.Trim) = True Then
             GetRoundedOffDia = Math.Round(CDbl(input), 5)
-            GetRoundedOffDia = CStr(GetRoundedOffDia)
         Else
             GetRoundedOffDia = input
         End If
@@ -553,7 +552,7 @@ Public Module CommonFunctions
             Else
                 ' Codes 101 and 69 (e, E) are rejected outright because exponent text such as "1e1"
                 ' passes IsNumeric.
-                If Not IsNumeric(CStr(oTxtBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45 Then
+                If Not IsNumeric(oTxtBox.Text & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45 Then
                     KeyAsciCode = 0
                 End If
             End If
@@ -583,7 +582,7 @@ Public Module CommonFunctions
             If KeyAsciCode = 45 And AllowNegative Then
                 If oTxtBox.SelectionStart <> 0 Then KeyAsciCode = 0
             Else
-                If (Not IsNumeric(CStr(oTxtBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45) And KeyAsciCode <> 46 Then
+                If (Not IsNumeric(oTxtBox.Text & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45) And KeyAsciCode <> 46 Then
                     KeyAsciCode = 0
                 End If
 
@@ -611,7 +610,7 @@ Public Module CommonFunctions
             If KeyAsciCode = 45 And AllowNegative Then
                 If ComboBox.SelectionStart <> 0 Then KeyAsciCode = 0
             Else
-                If Not IsNumeric(CStr(ComboBox.Text) & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45 Then
+                If Not IsNumeric(ComboBox.Text & Chr(KeyAsciCode) & "1") Or KeyAsciCode = 101 Or KeyAsciCode = 69 Or KeyAsciCode = 45 Then
                     KeyAsciCode = 0
                 End If
             End If
@@ -1826,11 +1825,11 @@ Public Module CommonFunctions
                     If swFeat Is Nothing Then
 
                         swAttrDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
-                        swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                        swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                         If swAttr Is Nothing Then
                             ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
                             ReturnValue = swAttrDef.Register
-                            swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                            swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                             ParamStr = swAttr.GetParameter(ATTBName)
                             Exit While
                         Else
@@ -1840,7 +1839,7 @@ Public Module CommonFunctions
                                 ReturnValue = swAttrDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, 1, 0, 0)
                                 ReturnValue = swAttrDef.Register
 
-                                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                                 ParamStr = swAttr.GetParameter(ATTBName)
                                 Exit While
                             End If
@@ -1920,12 +1919,12 @@ Public Module CommonFunctions
             swFeat = oModel.FeatureByName(ATTB_SET_VESTMDTOOLSVIRTUALPART)
             If swFeat Is Nothing Then
                 swAttrDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
-                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                 If swAttr Is Nothing Then
                     ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
                     ReturnValue = swAttrDef.Register
 
-                    swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                    swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                     ParamStr = swAttr.GetParameter(ATTBName)
 
                 Else
@@ -1935,7 +1934,7 @@ Public Module CommonFunctions
                         ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
 
                         ReturnValue = swAttrDef.Register
-                        swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                        swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
 
                     End If
                 End If
@@ -1985,7 +1984,7 @@ Public Module CommonFunctions
         swFeat = oModel.FeatureByName(ATTB_SET_VESTMDTOOLSVIRTUALPART)
         If swFeat Is Nothing Then
             swAttrDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
-            swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+            swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
 
             If swAttr Is Nothing Then
                 ReturnValue = swAttrDef.AddParameter(ATTB_VESTVIRTUALCAVITIES, 1, 0, 0)
@@ -1996,20 +1995,20 @@ Public Module CommonFunctions
                 ReturnValue = swAttrDef.AddParameter(ATTB_VESTDESIGNMODE, 1, 0, 0)
                 ReturnValue = swAttrDef.Register
 
-                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
 
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALCAVITIES)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALENVELOPES)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALSLOTS)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALUNDERCUTS)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALORING)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTDESIGNMODE)
-                ReturnValue = ParamStr.SetStringValue2("Virtual", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("Virtual", swInConfigurationOpts_e.swThisConfiguration, "")
             Else
 
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALCAVITIES)
@@ -2022,20 +2021,20 @@ Public Module CommonFunctions
                     ReturnValue = swAttrDef.AddParameter(ATTB_VESTVIRTUALORING, 1, 0, 0)
                     ReturnValue = swAttrDef.AddParameter(ATTB_VESTDESIGNMODE, 1, 0, 0)
                     ReturnValue = swAttrDef.Register
-                    swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                    swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                     ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALCAVITIES)
                 End If
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALENVELOPES)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALSLOTS)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALUNDERCUTS)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTVIRTUALORING)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_VESTDESIGNMODE)
-                ReturnValue = ParamStr.SetStringValue2("Virtual", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("Virtual", swInConfigurationOpts_e.swThisConfiguration, "")
 
             End If
         Else
@@ -2096,7 +2095,7 @@ Public Module CommonFunctions
         If oFeature.Select2(True, Nothing) Then
 
             swAttrDef = SwApp.DefineAttribute(ATTBName)
-            swAttr = swAttrDef.CreateInstance5(oModel, myFeature, ATTBName, 1, 1)
+            swAttr = swAttrDef.CreateInstance5(oModel, myFeature, ATTBName, 1, swInConfigurationOpts_e.swThisConfiguration)
 
             If swAttr Is Nothing Then
                 ' When CavityData.IsMDToolsLite is set, the structure parameter name gets an "L"
@@ -2115,25 +2114,25 @@ Public Module CommonFunctions
                 ReturnValue = swAttrDef.AddParameter(ATTB_ENTITYTYPE, 1, 0, 0)
                 ReturnValue = swAttrDef.Register
 
-                swAttr = swAttrDef.CreateInstance5(oModel, myFeature, ATTBName, 1, 1)
+                swAttr = swAttrDef.CreateInstance5(oModel, myFeature, ATTBName, 1, swInConfigurationOpts_e.swThisConfiguration)
                 If VESTReadCavityData965.Extensions.classes.CavityData.IsMDToolsLite Then
                     ParamStr = swAttr.GetParameter(ATTB_VIRTUALCAVITYSTRUCTURE & "L")
                 Else
                     ParamStr = swAttr.GetParameter(ATTB_VIRTUALCAVITYSTRUCTURE)
                 End If
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_CAVITYNORMAL)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_CENTERPOINT)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_ROTATION)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_CHILDFEATUREID)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_PARENTFEATUREID)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_ENTITYTYPE)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
             Else
                 If VESTReadCavityData965.Extensions.classes.CavityData.IsMDToolsLite Then
                     ParamStr = swAttr.GetParameter(ATTB_VIRTUALCAVITYSTRUCTURE & "L")
@@ -2156,26 +2155,26 @@ Public Module CommonFunctions
                     ReturnValue = swAttrDef.AddParameter(ATTB_ENTITYTYPE, 1, 0, 0)
                     ReturnValue = swAttrDef.Register
 
-                    swAttr = swAttrDef.CreateInstance5(oModel, myFeature, ATTBName, 1, 1)
+                    swAttr = swAttrDef.CreateInstance5(oModel, myFeature, ATTBName, 1, swInConfigurationOpts_e.swThisConfiguration)
                     If VESTReadCavityData965.Extensions.classes.CavityData.IsMDToolsLite Then
                         ParamStr = swAttr.GetParameter(ATTB_VIRTUALCAVITYSTRUCTURE & "L")
                     Else
                         ParamStr = swAttr.GetParameter(ATTB_VIRTUALCAVITYSTRUCTURE)
                     End If
                 End If
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_CAVITYNORMAL)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_CENTERPOINT)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_ROTATION)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_CHILDFEATUREID)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_PARENTFEATUREID)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
                 ParamStr = swAttr.GetParameter(ATTB_ENTITYTYPE)
-                ReturnValue = ParamStr.SetStringValue2("", 1, "")
+                ReturnValue = ParamStr.SetStringValue2("", swInConfigurationOpts_e.swThisConfiguration, "")
             End If
         Else
             Return False
@@ -2201,14 +2200,14 @@ Public Module CommonFunctions
         swFeat = oModel.FeatureByName(ATTB_SET_VESTMDTOOLSVIRTUALPART)
         If swFeat Is Nothing Then
             swAttrDef = SwApp.DefineAttribute(ATTB_SET_VESTMDTOOLSVIRTUALPART)
-            swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+            swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
 
             If swAttr Is Nothing Then
                 ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
 
                 ReturnValue = swAttrDef.Register
 
-                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                 ParamStr = swAttr.GetParameter(ATTBName)
             Else
 
@@ -2217,7 +2216,7 @@ Public Module CommonFunctions
                     ReturnValue = swAttr.Delete(True)
                     ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
                     ReturnValue = swAttrDef.Register
-                    swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                    swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
 
                     ParamStr = swAttr.GetParameter(ATTBName)
                 End If
@@ -2242,14 +2241,14 @@ Public Module CommonFunctions
                 ReturnValue = swAttr.Delete(True)
                 ReturnValue = swAttrDef.AddParameter(ATTBName, 1, 0, 0)
                 ReturnValue = swAttrDef.Register
-                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, 1)
+                swAttr = swAttrDef.CreateInstance5(oModel, oModel, ATTB_SET_VESTMDTOOLSVIRTUALPART, 1, swInConfigurationOpts_e.swThisConfiguration)
                 For Each PartParamName As String In PartParamNames
-                    If OldValues.Contains(PartParamName) Then ReturnValue = swAttr.GetParameter(PartParamName).SetStringValue2(OldValues(PartParamName), 1, "")
+                    If OldValues.Contains(PartParamName) Then ReturnValue = swAttr.GetParameter(PartParamName).SetStringValue2(OldValues(PartParamName), swInConfigurationOpts_e.swThisConfiguration, "")
                 Next
                 ParamStr = swAttr.GetParameter(ATTBName)
             End If
         End If
-        ReturnValue = ParamStr.SetStringValue2(ATTBVaule, 1, "")
+        ReturnValue = ParamStr.SetStringValue2(ATTBVaule, swInConfigurationOpts_e.swThisConfiguration, "")
         swFeat = Nothing
         swAttr = Nothing
         ParamStr = Nothing
@@ -2282,7 +2281,7 @@ Public Module CommonFunctions
                         Catch exp As Exception
                         End Try
                         If Not ParamStr Is Nothing Then
-                            ReturnValue = ParamStr.SetStringValue2(ATTBVaule, 1, "")
+                            ReturnValue = ParamStr.SetStringValue2(ATTBVaule, swInConfigurationOpts_e.swThisConfiguration, "")
                             Exit While
                         End If
 
@@ -2432,34 +2431,34 @@ Public Module CommonFunctions
     ''' piece is replaced by its value. "$DIA X $DEPTH" splits into "", "DIA X " and "DEPTH", giving
     ''' "6.35 X 4" without trailing zeros. Cavities not of type SLOT get the text back unchanged.
     ''' </summary>
-    Private Function GetSlotDimValuesFromMultipleParameter(ByVal PartDocumentObj As SolidWorks.Interop.sldworks.ModelDoc2, ByRef Diameter As String, ByRef oCavityData As VESTReadCavityData965.Extensions.classes.CavityData, ByVal IsDiaColumn As Boolean, ByVal IsDepthColumn As Boolean, ByVal DecimalValue As Int16, Optional ByVal TrailingZero As Short = 0, Optional ByVal FormattedString As String = "####0.000") As String
+    Private Function GetSlotDimValuesFromMultipleParameter(ByVal PartDocumentObj As SolidWorks.Interop.sldworks.ModelDoc2, ByRef InValue As String, ByRef oCavityData As VESTReadCavityData965.Extensions.classes.CavityData, ByVal IsDiaColumn As Boolean, ByVal IsDepthColumn As Boolean, ByVal DecimalValue As Int16, Optional ByVal TrailingZero As Short = 0, Optional ByVal FormattedString As String = "####0.000") As String
         Dim astr() As String
         Dim Appendstr As String = String.Empty
         Dim Prestr As String = String.Empty
-        Diameter = Trim(UCase(Diameter))
+        InValue = Trim(UCase(InValue))
         If oCavityData.CavityType.ToUpper = "SLOT".ToUpper Then
-            If Diameter = "" Then
+            If InValue = "" Then
                 GetSlotDimValuesFromMultipleParameter = ""
                 Exit Function
             Else
-                If (Diameter = "$DIA" Or Diameter = "$STEP0") And IsDiaColumn Then
-                    GetSlotDimValuesFromMultipleParameter = GetSlotDimValues(PartDocumentObj, Diameter, oCavityData, True, False, _
+                If (InValue = "$DIA" Or InValue = "$STEP0") And IsDiaColumn Then
+                    GetSlotDimValuesFromMultipleParameter = GetSlotDimValues(PartDocumentObj, InValue, oCavityData, True, False, _
                                                 False, TrailingZero, DecimalValue, FormattedString)
                     Exit Function
-                ElseIf (Diameter = "$DEPTH" Or Diameter = "$STEP0") And IsDiaColumn Then
-                    GetSlotDimValuesFromMultipleParameter = GetSlotDimValues(PartDocumentObj, Diameter, oCavityData, False, True, _
+                ElseIf (InValue = "$DEPTH" Or InValue = "$STEP0") And IsDiaColumn Then
+                    GetSlotDimValuesFromMultipleParameter = GetSlotDimValues(PartDocumentObj, InValue, oCavityData, False, True, _
                                                 False, TrailingZero, DecimalValue, FormattedString)
                     Exit Function
-                ElseIf Diameter = "$STEP0" And Not IsDiaColumn And Not IsDepthColumn Then
-                    GetSlotDimValuesFromMultipleParameter = Diameter
+                ElseIf InValue = "$STEP0" And Not IsDiaColumn And Not IsDepthColumn Then
+                    GetSlotDimValuesFromMultipleParameter = InValue
                     Exit Function
-                ElseIf Diameter = "$WIDTH" Then
+                ElseIf InValue = "$WIDTH" Then
                     GetSlotDimValuesFromMultipleParameter = GetSlotWidth(PartDocumentObj, oCavityData)
                     Exit Function
-                ElseIf InStr(Diameter, "$DIA") > 0 Or InStr(Diameter, "$WIDTH") > 0 Or InStr(Diameter, "$DEPTH") > 0 Or InStr(Diameter, "$STEP0") > 0 Then
+                ElseIf InStr(InValue, "$DIA") > 0 Or InStr(InValue, "$WIDTH") > 0 Or InStr(InValue, "$DEPTH") > 0 Or InStr(InValue, "$STEP0") > 0 Then
                     Dim StrArray() As String
                     Dim Str As String = ""
-                    StrArray = Diameter.Split("$")
+                    StrArray = InValue.Split("$")
                     Dim i As Int16
                     For i = LBound(StrArray) To UBound(StrArray)
                         Dim FinalDim As String
@@ -2505,21 +2504,21 @@ Public Module CommonFunctions
                     Next
 
                     If Str.Trim = "" Then
-                        GetSlotDimValuesFromMultipleParameter = Diameter
+                        GetSlotDimValuesFromMultipleParameter = InValue
                         Exit Function
                     Else
                         GetSlotDimValuesFromMultipleParameter = Str
                     End If
 
                 Else
-                    GetSlotDimValuesFromMultipleParameter = Diameter
+                    GetSlotDimValuesFromMultipleParameter = InValue
                     Exit Function
                 End If
 
             End If
 
         Else
-            GetSlotDimValuesFromMultipleParameter = Diameter
+            GetSlotDimValuesFromMultipleParameter = InValue
         End If
         Exit Function
     End Function
@@ -2702,41 +2701,41 @@ Public Module CommonFunctions
     ''' cavity-type check. Single tokens go back to GetUnderCutDimValues with multi-parameter
     ''' support off, which ends the recursion after one level.
     ''' </summary>
-    Private Function GetUndercutDimValuesFromMultipleParameter(ByVal InvAppObj As SolidWorks.Interop.sldworks.SldWorks, ByVal PartDocumentObj As SolidWorks.Interop.sldworks.ModelDoc2, ByRef Diameter As String, ByRef oCavityData As VESTReadCavityData965.Extensions.classes.CavityData, ByVal IsDiaColumn As Boolean, ByVal IsDepthColumn As Boolean, ByVal DecimalValue As Int16, ByVal LengthUnit As swLengthUnit_e, Optional ByVal TrailingZero As Short = 0, Optional ByVal FormattedString As String = "####0.000") As String
+    Private Function GetUndercutDimValuesFromMultipleParameter(ByVal InvAppObj As SolidWorks.Interop.sldworks.SldWorks, ByVal PartDocumentObj As SolidWorks.Interop.sldworks.ModelDoc2, ByRef InValue As String, ByRef oCavityData As VESTReadCavityData965.Extensions.classes.CavityData, ByVal IsDiaColumn As Boolean, ByVal IsDepthColumn As Boolean, ByVal DecimalValue As Int16, ByVal LengthUnit As swLengthUnit_e, Optional ByVal TrailingZero As Short = 0, Optional ByVal FormattedString As String = "####0.000") As String
         Dim astr() As String
         Dim Appendstr As String = String.Empty
         Dim Prestr As String = String.Empty
-        Diameter = Trim(UCase(Diameter))
-        If Diameter = "" Then
+        InValue = Trim(UCase(InValue))
+        If InValue = "" Then
             GetUndercutDimValuesFromMultipleParameter = ""
             Exit Function
-        ElseIf (Diameter = "$DIA" Or Diameter = "$STEP0") And IsDiaColumn Then
-            GetUndercutDimValuesFromMultipleParameter = GetUnderCutDimValues(InvAppObj, PartDocumentObj, Diameter, oCavityData, True, False, _
+        ElseIf (InValue = "$DIA" Or InValue = "$STEP0") And IsDiaColumn Then
+            GetUndercutDimValuesFromMultipleParameter = GetUnderCutDimValues(InvAppObj, PartDocumentObj, InValue, oCavityData, True, False, _
                                         False, TrailingZero, DecimalValue, LengthUnit, FormattedString)
             Exit Function
-        ElseIf (Diameter = "$DEPTH" Or Diameter = "$STEP0") And IsDepthColumn Then
-            GetUndercutDimValuesFromMultipleParameter = GetUnderCutDimValues(InvAppObj, PartDocumentObj, Diameter, oCavityData, False, True, _
+        ElseIf (InValue = "$DEPTH" Or InValue = "$STEP0") And IsDepthColumn Then
+            GetUndercutDimValuesFromMultipleParameter = GetUnderCutDimValues(InvAppObj, PartDocumentObj, InValue, oCavityData, False, True, _
                                         False, TrailingZero, DecimalValue, LengthUnit, FormattedString)
             Exit Function
-        ElseIf Diameter = "$STEP0" And Not IsDiaColumn And Not IsDepthColumn Then
-            GetUndercutDimValuesFromMultipleParameter = Diameter
+        ElseIf InValue = "$STEP0" And Not IsDiaColumn And Not IsDepthColumn Then
+            GetUndercutDimValuesFromMultipleParameter = InValue
             Exit Function
-        ElseIf Diameter = "$Height" Then
+        ElseIf InValue = "$Height" Then
             GetUndercutDimValuesFromMultipleParameter = GetUndercutHeight(oCavityData)
             Exit Function
-        ElseIf Diameter = "$OFFSET" Then
+        ElseIf InValue = "$OFFSET" Then
             GetUndercutDimValuesFromMultipleParameter = GetUnderOffset(oCavityData, LengthUnit)
             Exit Function
 
-        ElseIf InStr(Diameter, "$DIA") > 0 Or InStr(Diameter, "$HEIGHT") > 0 Or InStr(Diameter, "$DEPTH") > 0 Or
-            InStr(Diameter, "$STEP0") > 0 Or InStr(Diameter, "$OFFSET") > 0 Then
+        ElseIf InStr(InValue, "$DIA") > 0 Or InStr(InValue, "$HEIGHT") > 0 Or InStr(InValue, "$DEPTH") > 0 Or
+            InStr(InValue, "$STEP0") > 0 Or InStr(InValue, "$OFFSET") > 0 Then
             Dim StrArray() As String
             Dim Str As String = ""
 
             ' For example, "$HEIGHT / $OFFSET" splits into "", "HEIGHT / " and "OFFSET", and each
             ' keyword is replaced by its formatted value. Pieces are tested in the order DIA,
             ' HEIGHT, DEPTH, OFFSET, STEP0.
-            StrArray = Diameter.Split("$")
+            StrArray = InValue.Split("$")
             Dim i As Int16
             For i = LBound(StrArray) To UBound(StrArray)
                 If InStr(StrArray(i), "DIA") > 0 Then
@@ -2783,14 +2782,14 @@ Public Module CommonFunctions
             Next
 
             If Str.Trim = "" Then
-                GetUndercutDimValuesFromMultipleParameter = Diameter
+                GetUndercutDimValuesFromMultipleParameter = InValue
                 Exit Function
             Else
                 GetUndercutDimValuesFromMultipleParameter = Str
             End If
 
         Else
-            GetUndercutDimValuesFromMultipleParameter = Diameter
+            GetUndercutDimValuesFromMultipleParameter = InValue
             Exit Function
         End If
 
@@ -2962,12 +2961,12 @@ Public Module CommonFunctions
                         C = B(0)
                         D = B(1)
                         ' C / D divides two strings, which VB converts to numbers before dividing.
-                        EvaluateToDoubleT = CDbl(a) + CDbl(C / D)
+                        EvaluateToDoubleT = CDbl(a) + C / D
                     Else
                         B = Split(CDia, "/")
                         C = B(0)
                         D = B(1)
-                        EvaluateToDoubleT = CDbl(C / D)
+                        EvaluateToDoubleT = C / D
                     End If
                 End If
         End Select
