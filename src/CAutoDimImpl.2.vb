@@ -7,7 +7,7 @@ Imports VESTLocalization
 Partial Public Class CAutoDimImpl
 
 
-#Region " Public Functions of Class (F.S 1)"
+#Region "Dimension Face A"
 
     ''' <summary>
     ''' Adds ordinate dimensions to drawing view "A" in two passes. The first pass groups cavity
@@ -30,7 +30,7 @@ Partial Public Class CAutoDimImpl
 
             ' Maps each queued far-side point's running index to its cavity name during the
             ' vertical pass. The horizontal pass replaces it with a new collection.
-            Dim oTempFaceCollection As New Collection
+            Dim oCavityNameOtherSide As New Collection
 
             DrawingDocumentObj.ActivateView(oDrgView.Name)
 
@@ -47,10 +47,10 @@ Partial Public Class CAutoDimImpl
             oCavityListOnFace.SortByCoordinateX() 'ClosestToFarthestX
 
 
-            ' Yordinate holds the midpoint of vOutLine(0) and vOutLine(2) and is passed to
-            ' ViewZoomTo2 as the first coordinate of the zoom box. Xordinate holds the midpoint of
+            ' dZoomCenterX holds the midpoint of vOutLine(0) and vOutLine(2) and is passed to
+            ' ViewZoomTo2 as the first coordinate of the zoom box. dZoomCenterY holds the midpoint of
             ' entries 1 and 3 and is passed second.
-            Dim Yordinate, Xordinate As Double
+            Dim dZoomCenterX, dZoomCenterY As Double
 
             ' Only the codes "1" to "4" are handled. Each stores the code in strOrigin and asks
             ' GetOriginPtFromBlock for a model-space point built from vBoundingBoxForManifold. Any
@@ -187,8 +187,8 @@ Partial Public Class CAutoDimImpl
             DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
 
             'Centre of the view outline, used to zoom in for precise selection of entities
-            Yordinate = (vOutLine(0) + vOutLine(2)) / 2
-            Xordinate = (vOutLine(1) + vOutLine(3)) / 2
+            dZoomCenterX = (vOutLine(0) + vOutLine(2)) / 2
+            dZoomCenterY = (vOutLine(1) + vOutLine(3)) / 2
 
             ' The probe walks from index 99 down to 4 along view Y at the origin's view X, so the
             ' first hit is the one nearest the far end. Missing all 96 positions leaves boolstat
@@ -218,7 +218,7 @@ Partial Public Class CAutoDimImpl
             'If we cannot find the entity in this view
             If (notFound = False) Then
                 'Changed to increase precision of selection
-                DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                 ' The upper bound is read once when the For starts. The body moves i past each
                 ' group by setting it to j - 1 before Next.
                 For i = 1 To oCavityListOnFace.getCount()
@@ -397,7 +397,7 @@ Partial Public Class CAutoDimImpl
                                 ' The key "Index-n" uses the count just after Add, so n equals the
                                 ' point's 1-based position in oPtsOnOtherSide. The later round
                                 ' looks the cavity name up by that position.
-                                oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                 ' Clearing the array makes the next ReDim Preserve start from a
                                 ' new array, so coordinates already added to the collection are
                                 ' not overwritten.
@@ -414,7 +414,7 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(1) = maxOrd
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                    oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
@@ -480,7 +480,7 @@ Partial Public Class CAutoDimImpl
                             ' If all 96 probes miss, BlockLengthDimensioned stays False, and a
                             ' later round or call can try again.
                             If boolstat = True Then
-                                DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                                 ' The flag is set as soon as the far edge is selected.
                                 BlockLengthDimensioned = True
 
@@ -534,7 +534,7 @@ Partial Public Class CAutoDimImpl
                                 index = index + 1
                             Loop
                             If boolstat = True Then
-                                DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                                 ' Marks the width done as soon as its edge is selected.
                                 BlockWidthDimensioned = True
                                 If (firstTime) Then
@@ -612,7 +612,7 @@ Partial Public Class CAutoDimImpl
                 ' If the edge is missed, the queued points are neither selected nor listed as
                 ' missing.
                 If (notFound = False) Then
-                    DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                    DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                     'Dimension the points collected for the other side of the manifold view
                     For i = 1 To oPtsOnOtherSide.Count
                         ' Each entry is the three-element array stored earlier. Collection
@@ -622,7 +622,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = False Then
                             ' Example: the third queued point was stored with key "Index-3", so a
                             ' failed selection here records that cavity's name.
-                            AddCavityToList(missingCavityCollectionA, oTempFaceCollection("Index-" & i.ToString))
+                            AddCavityToList(missingCavityCollectionA, oCavityNameOtherSide("Index-" & i.ToString))
                         End If
                         If (firstTime) Then
                             ' The text goes DIMSHIFTVALUE above the far point when YDir is
@@ -659,7 +659,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockLengthDimensioned = True
                             ' Placement follows the Top or Bottom rule with oOtherEdge's view X, and
                             ' firstTime is cleared so the width step below only adds its edge.
@@ -702,7 +702,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockWidthDimensioned = True
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Xdim = VerticalDimPositionEnum.Top) Then
@@ -732,7 +732,7 @@ Partial Public Class CAutoDimImpl
             ' Both collections are dropped once the vertical pass is done. The horizontal pass
             ' creates new ones.
             oPtsOnOtherSide = Nothing 'Release memory
-            oTempFaceCollection = Nothing 'Release memory
+            oCavityNameOtherSide = Nothing 'Release memory
             DrawingDocumentObj.SetPickMode()
 
             '=====================================================================================================================================
@@ -839,11 +839,11 @@ Partial Public Class CAutoDimImpl
             ' "Index-" keys start again from 1.
             firstTime = True
             oPtsOnOtherSide = New Collection 'Temporary collection to as point location at other side of manifold in case we need to dimension at other 
-            oTempFaceCollection = New Collection
+            oCavityNameOtherSide = New Collection
 
             If (notFound = False) Then
                 'Changed to increase precision of selection
-                DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                 ' Same grouping with the axes swapped. Consecutive cavities sharing view Y form
                 ' one row, and minOrd and maxOrd track its smallest and largest view X.
@@ -985,7 +985,7 @@ Partial Public Class CAutoDimImpl
                                 oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                                 oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                 oCoordOfPtForOtherSide = Nothing
                             End If
 
@@ -1000,7 +1000,7 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                    oTempFaceCollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count.ToString))
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
@@ -1058,7 +1058,7 @@ Partial Public Class CAutoDimImpl
                                 index = index + 1
                             Loop
                             If boolstat = True Then
-                                DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                                 BlockLengthDimensioned = True
                                 ' Placement X follows the Left or Right rule of the row ordinates,
@@ -1112,7 +1112,7 @@ Partial Public Class CAutoDimImpl
                                 index = index + 1
                             Loop
                             If boolstat = True Then
-                                DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                                 BlockWidthDimensioned = True
                                 If (firstTime) Then
                                     If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
@@ -1183,7 +1183,7 @@ Partial Public Class CAutoDimImpl
 
                 ' A missed edge skips the queued points without listing them as missing.
                 If (notFound = False) Then
-                    DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                    DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                     'Dimension the points collected for the other side of the manifold view
                     For i = 1 To oPtsOnOtherSide.Count
                         ' Entries and their "Index-" keys line up by 1-based position, as in the
@@ -1191,7 +1191,7 @@ Partial Public Class CAutoDimImpl
                         ocoord = oPtsOnOtherSide(i)
                         boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", ocoord(0), ocoord(1), ocoord(2), True, 0, Nothing, 0)
                         If boolstat = False Then
-                            AddCavityToList(missingCavityCollectionA, oTempFaceCollection("Index-" & i.ToString))
+                            AddCavityToList(missingCavityCollectionA, oCavityNameOtherSide("Index-" & i.ToString))
                         End If
                         ' Placement Y is the first queued point's Y. Placement X is DIMSHIFTVALUE
                         ' beyond the far point.
@@ -1228,7 +1228,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockLengthDimensioned = True
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then
@@ -1272,7 +1272,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(Yordinate - 0.001, Xordinate - 0.001, 0, Yordinate + 0.001, Xordinate + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockWidthDimensioned = True
                             If (firstTime) Then
                                 If (DrawingSetting.FaceTop_Ydim = HorizontalDimPositionEnum.Left) Then

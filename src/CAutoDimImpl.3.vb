@@ -27,13 +27,13 @@ Partial Public Class CAutoDimImpl
     ''' </summary>
     Private Sub DimesionFaceB()
         Dim strViewType As String
-        Dim strBcollection As Collection
-        Dim c As Double
-        Dim d As Double
+        Dim oCavityNameOtherSide As Collection
+        Dim dZoomCenterX As Double
+        Dim dZoomCenterY As Double
 
         ' Both names pass through UCaseN before they are compared, so only view "B" is
         ' processed; any other view returns before anything is selected or added.
-        strViewType = MAutoDim.GetmdToolsViewName(SWAppObj, oDrgView)
+        strViewType = MAutoDim.GetMDToolsViewName(SWAppObj, oDrgView)
         If UCaseN(strViewType) <> UCaseN("B") Then
             Return
         End If
@@ -41,7 +41,7 @@ Partial Public Class CAutoDimImpl
         ' Maps each deferred point's position in oPtsOnOtherSide, keyed "Index-n", to its
         ' cavity name, so a failed selection in the deferred chain can still be reported by
         ' name.
-        strBcollection = New Collection
+        oCavityNameOtherSide = New Collection
 
         DrawingDocumentObj.ActivateView(oDrgView.Name)
         ' Each pass starts from a new list filled from oCavityListOnFaceTemp and moved into
@@ -166,10 +166,10 @@ Partial Public Class CAutoDimImpl
         DrawingDocumentObj.GraphicsRedraw2()
         DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
 
-        ' (c, d) is the centre of the view outline; later a window only 0.002 wide around it
+        ' (dZoomCenterX, dZoomCenterY) is the centre of the view outline; later a window only 0.002 wide around it
         ' is zoomed to before the cavity points are selected.
-        c = (vOutLine(0) + vOutLine(2)) / 2
-        d = (vOutLine(1) + vOutLine(3)) / 2
+        dZoomCenterX = (vOutLine(0) + vOutLine(2)) / 2
+        dZoomCenterY = (vOutLine(1) + vOutLine(3)) / 2
 
         ' Walks a line through the origin parallel to view Y, one dimIncre step at a time,
         ' until an edge is hit. Append is False, so the edge found replaces any earlier
@@ -194,7 +194,7 @@ Partial Public Class CAutoDimImpl
         oPtsOnOtherSide = New Collection
         If Not notFound Then
             'centerhere
-            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
             For i = 1 To oCavityListOnFace.getCount
                 ' Each group starts at cavity i; minOrd and maxOrd will hold the lowest and
                 ' highest view Y among the cavities sharing its X.
@@ -337,7 +337,7 @@ Partial Public Class CAutoDimImpl
                                 ' so the deferred loop finds the cavity name with the same
                                 ' index i; the count only grows, so keys never repeat within a
                                 ' pass.
-                                strBcollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                 ' The Collection holds a reference to the array just added;
                                 ' erasing the variable makes the next ReDim Preserve allocate
                                 ' a new array instead of overwriting a stored point.
@@ -413,7 +413,7 @@ Partial Public Class CAutoDimImpl
                                 oCoordOfPtForOtherSide(1) = minOrd
                                 oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                strBcollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
 
                                 Erase oCoordOfPtForOtherSide
                             End If
@@ -450,7 +450,7 @@ Partial Public Class CAutoDimImpl
                         End While
 
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             ' Setting BlockLengthDimensioned once an edge is picked stops any
                             ' later attempt from probing for the length again.
                             BlockLengthDimensioned = True
@@ -501,7 +501,7 @@ Partial Public Class CAutoDimImpl
                         End While
 
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockHeightDimensioned = True
                             If firstTime Then
                                 If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
@@ -569,7 +569,7 @@ Partial Public Class CAutoDimImpl
 
             If Not notFound Then
                 'centerhere
-                DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                 ' A new chain: the first deferred point selected triggers its
                 ' AddOrdinateDimension.
                 firstTime = True
@@ -581,9 +581,9 @@ Partial Public Class CAutoDimImpl
                     boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", ocoord(0), ocoord(1), ocoord(2), True, 0, Nothing, 0)
 
                     If Not boolstat Then
-                        ' The cavity name is read from strBcollection under the same "Index-i"
+                        ' The cavity name is read from oCavityNameOtherSide under the same "Index-i"
                         ' key it was stored with.
-                        AddCavityToList(missingCavityCollectionB, strBcollection("Index-" & i.ToString))
+                        AddCavityToList(missingCavityCollectionB, oCavityNameOtherSide("Index-" & i.ToString))
                     End If
                     If firstTime Then
 
@@ -624,7 +624,7 @@ Partial Public Class CAutoDimImpl
                         End While
 
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockLengthDimensioned = True
                             If firstTime Then
                                 If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
@@ -675,7 +675,7 @@ Partial Public Class CAutoDimImpl
                         End While
 
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockHeightDimensioned = True
                             If firstTime Then
                                 If DrawingSetting.FaceFront_Xdim = VerticalDimPositionEnum.Top Then
@@ -811,12 +811,12 @@ Partial Public Class CAutoDimImpl
         oPtsOnOtherSide = New Collection
         ' The name map restarts along with the deferred list, so "Index-1" again names the
         ' first deferred point of this axis.
-        strBcollection = Nothing
-        strBcollection = New Collection
+        oCavityNameOtherSide = Nothing
+        oCavityNameOtherSide = New Collection
 
         If Not notFound Then
             'centerhere
-            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
             For i = 1 To oCavityListOnFace.getCount
                 ' Groups cavities sharing a view Y, tracking their lowest and highest view X
                 ' in minOrd and maxOrd.
@@ -979,7 +979,7 @@ Partial Public Class CAutoDimImpl
                                 oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                                 oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                strBcollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
 
                                 Erase oCoordOfPtForOtherSide
                             End If
@@ -997,7 +997,7 @@ Partial Public Class CAutoDimImpl
                                 oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                                 oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                strBcollection.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
 
                                 Erase oCoordOfPtForOtherSide
                             End If
@@ -1066,7 +1066,7 @@ Partial Public Class CAutoDimImpl
                         End While
 
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockLengthDimensioned = True
                             If firstTime Then
                                 If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
@@ -1119,7 +1119,7 @@ Partial Public Class CAutoDimImpl
                         End While
 
                         If boolstat Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             BlockHeightDimensioned = True
                             If firstTime Then
                                 firstTime = False
@@ -1170,7 +1170,7 @@ Partial Public Class CAutoDimImpl
 
             If Not notFound Then
                 'centerhere
-                DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                 For i = 1 To oPtsOnOtherSide.Count
                     ocoord = oPtsOnOtherSide.Item(i)
@@ -1180,7 +1180,7 @@ Partial Public Class CAutoDimImpl
                     boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", ocoord(0), ocoord(1), ocoord(2), True, 0, Nothing, 0)
 
                     If Not boolstat Then
-                        AddCavityToList(missingCavityCollectionB, strBcollection("Index-" & i.ToString))
+                        AddCavityToList(missingCavityCollectionB, oCavityNameOtherSide("Index-" & i.ToString))
                     End If
                     If firstTime Then
                         ' Text sits 0.0127 above the origin's view Y and DIMSHIFTVALUE from
@@ -1218,7 +1218,7 @@ Partial Public Class CAutoDimImpl
                     End While
 
                     If boolstat Then
-                        DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                         BlockLengthDimensioned = True
                         If firstTime Then
                             If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then
@@ -1267,7 +1267,7 @@ Partial Public Class CAutoDimImpl
                     End While
 
                     If boolstat Then
-                        DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                         BlockHeightDimensioned = True
                         If firstTime Then
                             If DrawingSetting.FaceFront_Ydim = HorizontalDimPositionEnum.Left Then

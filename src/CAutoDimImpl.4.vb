@@ -20,7 +20,7 @@ Partial Public Class CAutoDimImpl
     Private Sub DimesionFaceC()
         ' Holds the cavity names of points deferred to the other side, keyed "Index-n", where n is
         ' the point's position in oPtsOnOtherSide. The Y pass replaces it with a fresh collection.
-        Dim VtsOnOtherSide As Collection
+        Dim oCavityNameOtherSide As Collection
         Dim sDrgViewName As String
         Dim dZoomCenterX As Double
         Dim dZoomCenterY As Double
@@ -32,7 +32,7 @@ Partial Public Class CAutoDimImpl
         ' Both sides go through UCaseN, so the match ignores case. Any other view falls through to
         ' End Sub with nothing selected or dimensioned.
         If UCaseN(sDrgViewName) = UCaseN("C") Then
-            VtsOnOtherSide = New Collection
+            oCavityNameOtherSide = New Collection
             'Check if Actual view matches MD Tools view name
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             ' A fresh list is filled through oCavityListOnFaceTemp.CopyCavityData on each pass, so
@@ -314,7 +314,7 @@ Partial Public Class CAutoDimImpl
                                     ' point's position with the cavity name, so the second chain
                                     ' can report a failed pick by name. Keys stay unique because
                                     ' the count only grows.
-                                    VtsOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
@@ -393,7 +393,7 @@ Partial Public Class CAutoDimImpl
                                 oCoordOfPtForOtherSide(1) = minOrd
                                 oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                VtsOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                 oCoordOfPtForOtherSide = Nothing
                             End If
                         End If
@@ -546,7 +546,7 @@ Partial Public Class CAutoDimImpl
                         ' used when the point was stored.
                         If boolstat = False Then
                             'selection is not successfull
-                            Call AddCavityToList(missingCavityCollectionC, VtsOnOtherSide.Item("Index-" & i.ToString))
+                            Call AddCavityToList(missingCavityCollectionC, oCavityNameOtherSide.Item("Index-" & i.ToString))
                         End If
                         If firstTime = True Then
                             ' The second chain is placed at origin X minus 0.0127 and at the next
@@ -738,10 +738,10 @@ Partial Public Class CAutoDimImpl
             End If
             firstTime = True
             oPtsOnOtherSide = New Collection
-            ' VtsOnOtherSide is replaced so that keys from "Index-1" onward can be reused for this
+            ' oCavityNameOtherSide is replaced so that keys from "Index-1" onward can be reused for this
             ' pass's stored points without clashing.
-            VtsOnOtherSide = Nothing
-            VtsOnOtherSide = New Collection
+            oCavityNameOtherSide = Nothing
+            oCavityNameOtherSide = New Collection
             If notFound = False Then
                 DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
                 ' Same group-and-skip loop as the X pass, with i jumping to j - 1 after each group
@@ -881,7 +881,7 @@ Partial Public Class CAutoDimImpl
                                 oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                                 oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                VtsOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                 oCoordOfPtForOtherSide = Nothing
                             End If
                         Else
@@ -896,7 +896,7 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                                    VtsOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
@@ -1082,7 +1082,7 @@ Partial Public Class CAutoDimImpl
                         boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", ocoord(0), ocoord(1), ocoord(2), True, 0, Nothing, 0)
                         If boolstat = False Then
                             'selection is not successfull
-                            Call AddCavityToList(missingCavityCollectionC, VtsOnOtherSide.Item("Index-" & i.ToString))
+                            Call AddCavityToList(missingCavityCollectionC, oCavityNameOtherSide.Item("Index-" & i.ToString))
                         End If
 
                         If firstTime = True Then

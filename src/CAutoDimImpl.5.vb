@@ -36,7 +36,7 @@ Partial Public Class CAutoDimImpl
         ' Maps keys of the form "Index-n" to cavity names, where n is the 1-based position of a
         ' deferred point in oPtsOnOtherSide, so a deferred point that later fails to select can
         ' still be reported under its cavity's name.
-        Dim cavIndicesForMissingCavitiesOnOtherSide As New Collection
+        Dim oCavityNameOtherSide As New Collection
         'Activate the view that needs to be dimensioned and create a new cavity collection object.
         DrawingDocumentObj.ActivateView(oDrgView.Name)
         ' A new list is created for each pass and filled from oCavityListOnFaceTemp, which both
@@ -141,7 +141,7 @@ Partial Public Class CAutoDimImpl
         ' which block edges are probed and the X at which block dimension text is placed.
         oOtherEdge = SWMathUtil.CreatePoint(dotherEdgeData)
         oOtherEdge = oOtherEdge.MultiplyTransform(oTransform)
-        Dim othLeftX, othLeftY As Double
+        Dim dZoomCenterX, dZoomCenterY As Double
         'Activate the drawing view on which the selection needs to be made
         boolstat = DrawingDocumentObj.ActivateView(oDrgView.Name)
         'Loop for finding the center point with the minimum Y-ordinate but then the same X ordinate
@@ -156,12 +156,12 @@ Partial Public Class CAutoDimImpl
         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
         DrawingDocumentObj.GraphicsRedraw2()
         DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
-        'The real X, Y co-ordinates of the other edge is (othLeftX, othLeftY). IMP: The oOtherEdge is random based on the increment, so DONT USE IT FOR READING ORDINATE VALUES.
-        othLeftX = (vOutLine(0) + vOutLine(2)) / 2
+        'The real X, Y co-ordinates of the other edge is (dZoomCenterX, dZoomCenterY). IMP: The oOtherEdge is random based on the increment, so DONT USE IT FOR READING ORDINATE VALUES.
+        dZoomCenterX = (vOutLine(0) + vOutLine(2)) / 2
         ' Centre of the view outline; every later close zoom uses a 0.002 square around it.
         ' Example: an outline from (0.10, 0.05) to (0.30, 0.25) gives a centre of (0.20, 0.15) and
         ' a zoom box from (0.199, 0.149) to (0.201, 0.151).
-        othLeftY = (vOutLine(1) + vOutLine(3)) / 2
+        dZoomCenterY = (vOutLine(1) + vOutLine(3)) / 2
         ' The probe runs from index 99 down to 5 on the vertical line through the origin at Y =
         ' origin Y + index × dimIncre, so the first hit is the edge nearest oNextPtInView.
         ' Example: origin Y 0.10 and next point Y 0.20 give dimIncre 0.001, so the probes run from
@@ -196,7 +196,7 @@ Partial Public Class CAutoDimImpl
         oPtsOnOtherSide = New Collection
         If Not notFound Then
             'Statement to zoom into the cavity
-            DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
             ' Groups cavities that share an X value. Because the list is sorted by X, equal values
             ' sit together; j walks forward while IsTendsToZero treats the X difference as zero,
             ' and minOrd and maxOrd track the group's smallest and largest Y.
@@ -339,7 +339,7 @@ Partial Public Class CAutoDimImpl
                                 ' The cavity name is stored under "Index-" plus the new Count, for
                                 ' example "Index-3" for the third deferred point, so the deferred
                                 ' loop can look it up with its own counter.
-                                cavIndicesForMissingCavitiesOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                 ' The variable is cleared so the next deferred point starts from a
                                 ' new ReDim.
                                 oCoordOfPtForOtherSide = Nothing
@@ -420,7 +420,7 @@ Partial Public Class CAutoDimImpl
                             oCoordOfPtForOtherSide(1) = minOrd
                             oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                             oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                            cavIndicesForMissingCavitiesOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                            oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                             oCoordOfPtForOtherSide = Nothing
                         End If
                     End If
@@ -461,7 +461,7 @@ Partial Public Class CAutoDimImpl
                     If boolstat Then
                         'Statement to zoom into the cavity
                         'In paper coordinates the lesser value should come first for x and y
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                         If firstTime Then
                             If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
@@ -516,7 +516,7 @@ Partial Public Class CAutoDimImpl
                     If boolstat Then
                         'Statement to zoom into the cavity
                         'In paper coordinates the lesser value should come first for x and y
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                         If firstTime Then
                             If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
@@ -585,7 +585,7 @@ Partial Public Class CAutoDimImpl
 
             If Not notFound Then
                 'Statement to zoom into the cavity
-                DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                 ' Walks the deferred points in the order they were stored; the counter i is also
                 ' the n in the "Index-n" key, so a failed selection is reported under the matching
                 ' cavity name.
@@ -595,7 +595,7 @@ Partial Public Class CAutoDimImpl
                     ocoord = oPtsOnOtherSide(i)
                     boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", ocoord(0), ocoord(1), ocoord(2), True, 0, Nothing, 0)
                     If boolstat = False Then
-                        AddCavityToList(missingCavityCollectionD, CStr(cavIndicesForMissingCavitiesOnOtherSide("Index-" & i.ToString)))
+                        AddCavityToList(missingCavityCollectionD, CStr(oCavityNameOtherSide("Index-" & i.ToString)))
                     End If
                     ' The single dimension for the deferred set is placed at origin X + 0.0127,
                     ' DIMSHIFTVALUE below the next point's Y when YDir is negative and above it
@@ -644,7 +644,7 @@ Partial Public Class CAutoDimImpl
 
                     If boolstat Then
                         'Statement to zoom into the cavity
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                         If firstTime Then
                             ' Inside this BothSides-only block the Else branch is the one taken:
                             ' the text goes DIMSHIFTVALUE below the next point's Y when YDir is
@@ -699,7 +699,7 @@ Partial Public Class CAutoDimImpl
 
                     If boolstat Then
                         'Statement to zoom into the cavity
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                         If firstTime Then
                             If DrawingSetting.FaceLeft_Xdim = VerticalDimPositionEnum.Top Then
                                 If YDir < 0 Then
@@ -830,11 +830,11 @@ Partial Public Class CAutoDimImpl
         ' The name map is replaced together with oPtsOnOtherSide so keys restart at "Index-1";
         ' keeping the old collection would make Add raise an error for a duplicate key whenever
         ' the first pass had deferred points.
-        cavIndicesForMissingCavitiesOnOtherSide = Nothing
-        cavIndicesForMissingCavitiesOnOtherSide = New Collection
+        oCavityNameOtherSide = Nothing
+        oCavityNameOtherSide = New Collection
         If Not notFound Then
             'Statement to zoom into the cavity
-            DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
             ' Groups cavities that share a Y value, tracking their smallest and largest X in
             ' minOrd and maxOrd; i = j - 1 at the end skips the rest of the group, as in the first
             ' pass.
@@ -955,7 +955,7 @@ Partial Public Class CAutoDimImpl
                                 oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                 ' Keys start again at "Index-1" because both collections were
                                 ' replaced before this loop.
-                                cavIndicesForMissingCavitiesOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                                oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                                 oCoordOfPtForOtherSide = Nothing
                             End If
                         Else
@@ -1028,7 +1028,7 @@ Partial Public Class CAutoDimImpl
                             oCoordOfPtForOtherSide(1) = oCavityListOnFace.getCenterPoint(i).ArrayData(1)
                             oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                             oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
-                            cavIndicesForMissingCavitiesOnOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
+                            oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & oPtsOnOtherSide.Count.ToString)
                             oCoordOfPtForOtherSide = Nothing
                         End If
                     End If
@@ -1066,7 +1066,7 @@ Partial Public Class CAutoDimImpl
 
                     If boolstat Then
                         'Statement to zoom into the cavity
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                         If firstTime Then
                             If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
@@ -1118,7 +1118,7 @@ Partial Public Class CAutoDimImpl
 
                     If boolstat Then
                         'Statement to zoom into the cavity
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                         If firstTime Then
                             If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
@@ -1182,14 +1182,14 @@ Partial Public Class CAutoDimImpl
             ' reported missing.
             If Not notFound Then
                 'Statement to zoom into the cavity
-                DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                 ' Each deferred point is selected by its stored coordinates, and a failure is
                 ' reported under the name stored with key "Index-i".
                 For i = 1 To oPtsOnOtherSide.Count
                     ocoord = oPtsOnOtherSide(i)
                     boolstat = oModelDocExtension.SelectByID2("", "EXTSKETCHPOINT", ocoord(0), ocoord(1), ocoord(2), True, 0, Nothing, 0)
                     If boolstat = False Then
-                        AddCavityToList(missingCavityCollectionD, CStr(cavIndicesForMissingCavitiesOnOtherSide("Index-" & i.ToString)))
+                        AddCavityToList(missingCavityCollectionD, CStr(oCavityNameOtherSide("Index-" & i.ToString)))
                     End If
                     ' The single dimension for this deferred set sits at Y = origin Y + 0.0127 and
                     ' at DIMSHIFTVALUE left of the next point's X when XDir is negative, right of
@@ -1234,7 +1234,7 @@ Partial Public Class CAutoDimImpl
 
                     If boolstat Then
                         'Statement to zoom into the cavity
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                         If firstTime Then
                             ' Inside this BothSides-only block the Else branch is taken: the text
                             ' goes DIMSHIFTVALUE right of the origin's X when XDir is negative and
@@ -1288,7 +1288,7 @@ Partial Public Class CAutoDimImpl
 
                     If boolstat Then
                         'Statement to zoom into the cavity
-                        DrawingDocumentObj.ViewZoomTo2(othLeftX - 0.001, othLeftY - 0.001, 0, othLeftX + 0.001, othLeftY + 0.001, 0)
+                        DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                         If firstTime Then
                             If DrawingSetting.FaceLeft_Ydim = HorizontalDimPositionEnum.Left Then
                                 If XDir < 0 Then

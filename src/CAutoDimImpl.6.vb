@@ -18,21 +18,21 @@ Partial Public Class CAutoDimImpl
     ''' </summary>
     Private Sub DimesionFaceE()
         ' "E" Face; "E" face has only one Horizontal/Vertical view
-        Dim DimesionedFaceE As String
+        Dim strViewName As String
         ' The returned name is also compared later against strFaceTOPutBlockHeight and
         ' strFaceTOPutBlockWidth, and there it is used as is, without UCaseN.
-        DimesionedFaceE = GetMDToolsViewName(SWAppObj, oDrgView)
+        strViewName = GetMDToolsViewName(SWAppObj, oDrgView)
         ' Both sides go through UCaseN before they are compared. For any other view the whole body
         ' is skipped and the drawing is left unchanged.
-        If UCaseN(DimesionedFaceE) = UCaseN("E") Then '
+        If UCaseN(strViewName) = UCaseN("E") Then '
             ''''''''''''''''''''''''''''''''
             'Prepare for all cavity dimensions in face-E
             ''''''''''''''''''''''''''''''''
-            Dim oCToM As Collection
-            ' oCToM maps the key "Index-n" to the cavity name of the nth entry in oPtsOnOtherSide.
+            Dim oCavityNameOtherSide As Collection
+            ' oCavityNameOtherSide maps the key "Index-n" to the cavity name of the nth entry in oPtsOnOtherSide.
             ' This lets a deferred point that fails to select later still be reported by name. It
             ' is created again before the second pass.
-            oCToM = New Collection
+            oCavityNameOtherSide = New Collection
 
             ' Activates the view so that the SelectByID2 calls below act on it at view
             ' coordinates.
@@ -52,7 +52,7 @@ Partial Public Class CAutoDimImpl
             ' scan in the loop below depends on that. Without the sort, one X value could form
             ' several groups and be picked more than once.
             oCavityListOnFace.SortByCoordinateX()
-            Dim X, Y As Double
+            Dim dZoomCenterX, dZoomCenterY As Double
             ''''''''''''''
             ' Bring origin point in the upper right view---- use for dimension datum
             ''''''''''''''''''''''''''''''''
@@ -85,7 +85,7 @@ Partial Public Class CAutoDimImpl
             ' GetManifoldAxisInDrawingView fills XDir and YDir. Below, their signs choose between
             ' the datum and the opposite boundary, and their values become components of the probe
             ' points.
-            GetManifoldAxisInDrawingView(SWAppObj, oTransform, DimesionedFaceE, XDir, YDir)
+            GetManifoldAxisInDrawingView(SWAppObj, oTransform, strViewName, XDir, YDir)
             ''''''''''''''''''''
             ' Bring dimensions for
             '''''''''''''''''''''''''''
@@ -176,10 +176,10 @@ Partial Public Class CAutoDimImpl
             DrawingDocumentObj.GraphicsRedraw2()
             DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
             ''
-            X = (vOutLine(0) + vOutLine(2)) / 2
-            ' X and Y hold the centre of the view outline. They stay fixed for the rest of the sub
+            dZoomCenterX = (vOutLine(0) + vOutLine(2)) / 2
+            ' dZoomCenterX and dZoomCenterY hold the centre of the view outline. They stay fixed for the rest of the sub
             ' and centre every tight zoom window used before sketch points are picked.
-            Y = (vOutLine(1) + vOutLine(3)) / 2
+            dZoomCenterY = (vOutLine(1) + vOutLine(3)) / 2
             ''
             index = 99
             ' Probes for an edge along view Y from the datum, starting 99 steps away and moving
@@ -211,7 +211,7 @@ Partial Public Class CAutoDimImpl
             If Not (notFound) Then
                 ' Zooms to a window 0.002 wide and 0.002 high around the outline centre before the
                 ' sketch points are picked.
-                DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                 ' Each turn of the loop handles one group of cavities that share a view X. At the
                 ' end of the turn the loop variable is moved to the group's last member, so Next
                 ' starts at the following group.
@@ -357,11 +357,11 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(1) = maxOrd
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     ' The new entry's 1-based position becomes the "Index-" key
-                                    ' under which oCToM stores the cavity name. It matches the
+                                    ' under which oCavityNameOtherSide stores the cavity name. It matches the
                                     ' index used when the deferred chain is picked.
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                     ''initialize collection in which PtsOnOtherSide added ;Following three line added
-                                    oCToM.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             Else
@@ -447,7 +447,7 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                     ''initialize collection in which PtsOnOtherSide added 
-                                    oCToM.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
 
@@ -466,7 +466,7 @@ Partial Public Class CAutoDimImpl
                 'Dimension Other Side Ordinates for views having only one view
                 'modification start to deal with the case for the vertical same coordinate
 
-                If strFaceTOPutBlockHeight = DimesionedFaceE And Not BlockHeightDimensioned Then
+                If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
                     ' The block height edge is added here only when this view was chosen for it,
                     ' it has not been dimensioned yet, and a chain was started in this pass. The
                     ' edge then joins that chain.
@@ -502,7 +502,7 @@ Partial Public Class CAutoDimImpl
 
                                 ' After a hit the tight zoom around the outline centre is
                                 ' restored.
-                                DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                                 If firstTime Then
                                     If DrawingSetting.FaceRight_Xdim = VerticalDimPositionEnum.Top Then
@@ -534,7 +534,7 @@ Partial Public Class CAutoDimImpl
                 ' The same steps for the block width. In this first pass, height and width are
                 ' handled only when IsBlockDimensionAlongXDirInThisView reports that they run
                 ' along view X.
-                If strFaceTOPutBlockWidth = DimesionedFaceE And Not BlockWidthDimensioned Then
+                If strFaceTOPutBlockWidth = strViewName And Not BlockWidthDimensioned Then
                     If Not firstTime Then
                         'for each cavity point on drawing of this face Xcordinate get the corrosponding bounding values
                         If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) Then
@@ -562,7 +562,7 @@ Partial Public Class CAutoDimImpl
                             If boolstat Then
 
 
-                                DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
 
                                 If firstTime Then
@@ -638,7 +638,7 @@ Partial Public Class CAutoDimImpl
                 If Not (notFound) Then
 
                     'Zoom In to the Block 
-                    DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                    DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                     ''
                     For i = 1 To oPtsOnOtherSide.Count
                         ''coord is the coordinates on other side's ordinte to be dimensioned    
@@ -650,7 +650,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = False Then
                             ' The cavity name is looked up with the same "Index-" key used when
                             ' the point was stored.
-                            AddCavityToList(missingCavityCollectionE, oCToM("Index-" & i.ToString))
+                            AddCavityToList(missingCavityCollectionE, oCavityNameOtherSide("Index-" & i.ToString))
                         End If
 
                         If firstTime Then
@@ -676,7 +676,7 @@ Partial Public Class CAutoDimImpl
                 ''''''
                 'Dimension Block Height point and wisth base edges for Face-E
 
-                If strFaceTOPutBlockHeight = DimesionedFaceE And Not BlockHeightDimensioned Then
+                If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
                     ' Here the height edge does not depend on Not firstTime. If no deferred point
                     ' started a chain, firstTime is still True and the edge, appended to the
                     ' current selection, receives the AddOrdinateDimension call itself.
@@ -702,7 +702,7 @@ Partial Public Class CAutoDimImpl
 
                         If boolstat Then
 
-                            DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                             If firstTime Then
                                 ' Under the Top setting the same LocY rule as the first
@@ -736,7 +736,7 @@ Partial Public Class CAutoDimImpl
                 End If
                 ' The same rules apply to the block width, still requiring that it runs along view
                 ' X.
-                If strFaceTOPutBlockWidth = DimesionedFaceE And Not BlockWidthDimensioned Then
+                If strFaceTOPutBlockWidth = strViewName And Not BlockWidthDimensioned Then
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) Then
                         BlockWidthDimensioned = True
 
@@ -758,7 +758,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat Then
 
 
-                            DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
 
                             If firstTime Then
@@ -888,7 +888,7 @@ Partial Public Class CAutoDimImpl
                 index = index + 1
             End While
             ' The tight zoom is applied whether or not an edge was hit.
-            DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
             If boolstat Then
                 notFound = False
             Else
@@ -898,7 +898,7 @@ Partial Public Class CAutoDimImpl
             ' New collections for the second pass's deferrals mean the keys start again at
             ' "Index-1".
             oPtsOnOtherSide = New Collection
-            oCToM = New Collection
+            oCavityNameOtherSide = New Collection
 
             If Not (notFound) Then
 
@@ -1075,7 +1075,7 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                     ''initialize collection in which PtsOnOtherSide added 
-                                    oCToM.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
                                     oCoordOfPtForOtherSide = Nothing
                                 End If
                             End If
@@ -1090,7 +1090,7 @@ Partial Public Class CAutoDimImpl
                                     oCoordOfPtForOtherSide(2) = oCavityListOnFace.getCenterPoint(i).ArrayData(2)
                                     oPtsOnOtherSide.Add(oCoordOfPtForOtherSide)
                                     ''initialize collection in which PtsOnOtherSide added ;Following three line added
-                                    oCToM.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
+                                    oCavityNameOtherSide.Add(oCavityListOnFace.getCavityName(i), "Index-" & (oPtsOnOtherSide.Count()).ToString)
                                     oCoordOfPtForOtherSide = Nothing
 
                                 End If
@@ -1147,7 +1147,7 @@ Partial Public Class CAutoDimImpl
                 'Other Side Ordinates
                 'modification start to deal with the case for the vertical same coordinate
                 ' Horizontal same coordinate condition modified for consisitancy 06/10/2008
-                If strFaceTOPutBlockHeight = DimesionedFaceE And Not BlockHeightDimensioned Then
+                If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
                     ' In the second pass the height edge is handled only when
                     ' IsBlockDimensionAlongXDirInThisView reports false. Because this is the
                     ' complement of the first pass's condition, at most one pass can take each
@@ -1176,7 +1176,7 @@ Partial Public Class CAutoDimImpl
 
                             If boolstat Then
 
-                                DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                                 If firstTime Then
 
@@ -1209,7 +1209,7 @@ Partial Public Class CAutoDimImpl
                     End If
                 End If
                 ' The same steps apply to the block width when it does not run along view X.
-                If strFaceTOPutBlockWidth = DimesionedFaceE And Not BlockWidthDimensioned Then
+                If strFaceTOPutBlockWidth = strViewName And Not BlockWidthDimensioned Then
                     If Not firstTime Then
                         'for each cavity point on drawing of this face Xcordinate get the corrosponding bounding values
                         If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) Then
@@ -1233,7 +1233,7 @@ Partial Public Class CAutoDimImpl
                             If boolstat Then
 
 
-                                DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
 
                                 If firstTime Then
@@ -1306,7 +1306,7 @@ Partial Public Class CAutoDimImpl
                 If Not (notFound) Then
 
                     'Zoom In to the Block 
-                    DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                    DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                     ''
                     For i = 1 To oPtsOnOtherSide.Count
                         ''coord is the coordinates on other side's ordinte to be dimensioned    
@@ -1317,7 +1317,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat = False Then
                             ' A failed pick is reported under the cavity name stored with the same
                             ' key.
-                            AddCavityToList(missingCavityCollectionE, oCToM("Index-" & i.ToString))
+                            AddCavityToList(missingCavityCollectionE, oCavityNameOtherSide("Index-" & i.ToString))
                         End If
 
                         If firstTime Then
@@ -1344,7 +1344,7 @@ Partial Public Class CAutoDimImpl
                 '' Dimension the right most point in face view from other side ordinate remaining cavity points
                 'Other Side Ordinates
                 '' Horizontal same coordinate condition modified for consisitancy 06/10/2008
-                If strFaceTOPutBlockHeight = DimesionedFaceE And Not BlockHeightDimensioned Then
+                If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
                     'for each cavity point on drawing of this face Xcordinate get the corrosponding bounding values
                     If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockHeightPoint, oBlockOriginPoint) Then
                         ' As in the first deferred section, this height block does not require an
@@ -1370,7 +1370,7 @@ Partial Public Class CAutoDimImpl
 
                         If boolstat Then
 
-                            DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                             If firstTime Then
 
@@ -1399,7 +1399,7 @@ Partial Public Class CAutoDimImpl
                     End If
                 End If
                 ' The same steps apply to the block width in the BothSides deferred section.
-                If strFaceTOPutBlockWidth = DimesionedFaceE And Not BlockWidthDimensioned Then
+                If strFaceTOPutBlockWidth = strViewName And Not BlockWidthDimensioned Then
                     'for each cavity point on drawing of this face Xcordinate get the corrosponding bounding values
                     If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) Then
                         BlockWidthDimensioned = True
@@ -1422,7 +1422,7 @@ Partial Public Class CAutoDimImpl
                         If boolstat Then
 
 
-                            DrawingDocumentObj.ViewZoomTo2(X - 0.001, Y - 0.001, 0, X + 0.001, Y + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
 
                             If firstTime Then

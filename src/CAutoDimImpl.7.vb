@@ -22,10 +22,10 @@ Partial Public Class CAutoDimImpl
         ' to select.
         Dim oCavityNameOtherSide As Collection
         Dim strFaceName As String
-        ' c and d hold the centre of vOutLine. Every later zoom to a 0.002-wide square is centred
+        ' dZoomCenterX and dZoomCenterY hold the centre of vOutLine. Every later zoom to a 0.002-wide square is centred
         ' on them, while the edge probes zoom out to the full outline first.
-        Dim c As Double
-        Dim d As Double
+        Dim dZoomCenterX As Double
+        Dim dZoomCenterY As Double
 
         ' The name read here decides everything. The body runs only for a view named F, compared
         ' case-insensitively through UCaseN, and any other view leaves the drawing and all shared
@@ -156,8 +156,8 @@ Partial Public Class CAutoDimImpl
             DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
             DrawingDocumentObj.GraphicsRedraw2()
             DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
-            c = (vOutLine(0) + vOutLine(2)) / 2
-            d = (vOutLine(1) + vOutLine(3)) / 2
+            dZoomCenterX = (vOutLine(0) + vOutLine(2)) / 2
+            dZoomCenterY = (vOutLine(1) + vOutLine(3)) / 2
             Do While Not boolstat And index < 100
                 ' Each probe looks for an edge at the origin's X, with Y moved by index steps.
                 ' Append is False, so a hit replaces any earlier selection and leaves the edge as
@@ -184,7 +184,7 @@ Partial Public Class CAutoDimImpl
             If notFound = False Then
 
                 ' 1. Making the view with the cavity to be dimensioned to fill  
-                DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
                 ' Walks the sorted list one column at a time. i is the first cavity of a column,
                 ' and j moves over the following cavities while IsTendsToZero accepts their X
@@ -453,7 +453,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 ' The block dimension's placement follows the cavity setting.
                                 ' Top puts it DIMSHIFTVALUE past the origin when YDir is
@@ -502,7 +502,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
@@ -562,7 +562,7 @@ Partial Public Class CAutoDimImpl
                 If notFound = False Then
 
                     ' 1. Making the view with the cavity to be dimensioned to fill  
-                    DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                    DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                     ' All deferred points share one dimension location: X is DIMSHIFTVALUE past
                     ' the origin, and Y is DIMSHIFTVALUE beyond the far point, below it when YDir
                     ' is negative and above it otherwise.
@@ -612,7 +612,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
@@ -655,7 +655,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 If DrawingSetting.FaceBack_Xdim = VerticalDimPositionEnum.Top Then
                                     If YDir < 0 Then
@@ -776,7 +776,7 @@ Partial Public Class CAutoDimImpl
 
             If notFound = False Then
                 ' 1. Making the view with the cavity to be dimensioned to fill  
-                DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                 ' Groups rows the same way the X pass groups columns. Consecutive cavities whose Y
                 ' is within tolerance form one row, and minOrd and maxOrd are the smallest and
                 ' largest X in it.
@@ -1019,7 +1019,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then
@@ -1066,7 +1066,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then
@@ -1121,7 +1121,7 @@ Partial Public Class CAutoDimImpl
                 If notFound = False Then
 
                     ' 1. Making the view with the cavity to be dimensioned to fill  
-                    DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                    DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                     For i = 1 To oPtsOnOtherSide.Count
 
                         ocoord = oPtsOnOtherSide(i)
@@ -1169,7 +1169,7 @@ Partial Public Class CAutoDimImpl
                         Loop
 
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
 
 
                             If firstTime = True Then
@@ -1217,7 +1217,7 @@ Partial Public Class CAutoDimImpl
                             index = index + 1
                         Loop
                         If boolstat = True Then
-                            DrawingDocumentObj.ViewZoomTo2(c - 0.001, d - 0.001, 0, c + 0.001, d + 0.001, 0)
+                            DrawingDocumentObj.ViewZoomTo2(dZoomCenterX - 0.001, dZoomCenterY - 0.001, 0, dZoomCenterX + 0.001, dZoomCenterY + 0.001, 0)
                             If firstTime = True Then
                                 If DrawingSetting.FaceBack_Ydim = HorizontalDimPositionEnum.Left Then
                                     If XDir < 0 Then

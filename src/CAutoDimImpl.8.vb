@@ -232,7 +232,7 @@ Partial Public Class CAutoDimImpl
                     ' never reused for this one.
                     oFPSketch = Nothing
 
-                    vSuppressionState = oFeature.IsSuppressed2(1, vConfigArr)
+                    vSuppressionState = oFeature.IsSuppressed2(swInConfigurationOpts_e.swThisConfiguration, vConfigArr)
                     ' IsSuppressed2 returns one state per configuration; only the last entry is
                     ' compared, as text, with "True", and a suppressed cavity is skipped.
                     If vSuppressionState(UBound(vSuppressionState)) <> "True" Then
@@ -411,7 +411,7 @@ Partial Public Class CAutoDimImpl
                                     If Not oEnvelopeSketch Is Nothing Then
                                         oSuppSketchFeat = oEnvelopeSketch
 
-                                        vSuppressionState = oSuppSketchFeat.IsSuppressed2(1, Nothing)
+                                        vSuppressionState = oSuppSketchFeat.IsSuppressed2(swInConfigurationOpts_e.swThisConfiguration, Nothing)
                                         If vSuppressionState(UBound(vSuppressionState)) <> "True" Then
                                             oFootPrintEnvelopeSketchCollection.Add(oSuppSketchFeat)
                                             oFPEnvelopeFaceName.Add(oCavityData.FaceLocation)
