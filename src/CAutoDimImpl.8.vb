@@ -514,7 +514,7 @@ Partial Public Class CAutoDimImpl
 
             If Not oAutoDimensionFormObj Is Nothing Then
                 oAutoDimensionFormObj.LabelStatus1.Text = resManager.GetString("AutoDimensioning")
-                oAutoDimensionFormObj.LabelStatus2.Text = CStr(0) & " %"
+                oAutoDimensionFormObj.LabelStatus2.Text = "0 %"
             End If
 
             oCavityData = Nothing
@@ -710,7 +710,7 @@ vNext:
             DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
             DrawingDocumentObj.ViewZoomtofit2()
             If Not oAutoDimensionFormObj Is Nothing Then
-                oAutoDimensionFormObj.LabelStatus2.Text = CStr(100) & " %"
+                oAutoDimensionFormObj.LabelStatus2.Text = "100 %"
             End If
             bret = DrawingDocumentObj.SetUserPreferenceIntegerValue(swUserPreferenceIntegerValue_e.swDetailingArrowStyleForDimensions, CurrentArrowStyle)
 

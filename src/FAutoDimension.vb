@@ -174,7 +174,7 @@ Public Class FAutoDimension
 
             ' Must run after GetSettings, because it copies objSettings into the offset box and
             ' the radio buttons.
-            FAutoDimension_Activated()
+            ShowSettings()
 
             ' Positions the dialog relative to the application window once the controls are
             ' filled.
@@ -460,7 +460,7 @@ Public Class FAutoDimension
             End If
             Try
                 ' The text is converted implicitly into the field of the part's unit, as
-                ' FAutoDimension_Activated shows it; non-numeric text throws, is ignored here, and
+                ' ShowSettings shows it; non-numeric text throws, is ignored here, and
                 ' the earlier value is kept.
                 If LengthUnit = swLengthUnit_e.swMM Then
                     objSettings.DimTextOffsetMM = Me.TextOffSet.Text
@@ -499,7 +499,7 @@ Public Class FAutoDimension
             Dim objSettingData As New WELRITODrawingGenerator965.Settings()
             objSettings = objSettingData.GetSettings()
             objSettingData = Nothing
-            FAutoDimension_Activated()
+            ShowSettings()
         Catch ex As Exception
 
         End Try
@@ -571,9 +571,9 @@ Public Class FAutoDimension
                 ' The API expects metres: 5 mm becomes 5 × 0.001 = 0.005, and 0.2 in becomes 0.2 ×
                 ' 0.0254 = 0.00508.
                 If LengthUnit = swLengthUnit_e.swMM Then
-                    offset = CDbl(objSettings.DimTextOffsetMM * 0.001)
+                    offset = objSettings.DimTextOffsetMM * 0.001
                 Else
-                    offset = CDbl(objSettings.DimTextOffset * 0.0254)
+                    offset = objSettings.DimTextOffset * 0.0254
                 End If
 
                 objCreateViews.DimensionBlock(oPartDoc, oDrawingDoc, offset)
@@ -617,7 +617,7 @@ Public Class FAutoDimension
                 LabelStatus1.Text = resManager.GetString("Readingcavitydata")
                 ' The status starts at 0 followed by a localized suffix; CAutoDimImpl receives
                 ' this form and can update these labels while it runs.
-                LabelStatus2.Text = CStr(0) & resManager.GetString("A9")
+                LabelStatus2.Text = "0" & resManager.GetString("A9")
                 Me.Refresh()
                 Application.DoEvents()
 
@@ -661,11 +661,11 @@ Public Class FAutoDimension
     End Sub
 
     ''' <summary>
-    ''' Not wired to an event; it is called from Load, the create handler and the options button.
+    ''' Called from Load, the create handler and the options button.
     ''' It fills the offset box with the unit's field and then applies the face options, so
     ''' objSettings must be loaded first.
     ''' </summary>
-    Private Sub FAutoDimension_Activated()
+    Private Sub ShowSettings()
 
         If LengthUnit = swLengthUnit_e.swMM Then
             TextOffSet.Text = CStr(objSettings.DimTextOffsetMM)
@@ -717,7 +717,7 @@ Public Class FAutoDimension
     ''' Opens the drawing options dialog at the cavity inspection page, owned by this form. The
     ''' choices on the form are saved before it opens, and what it saves is shown on the form after.
     ''' </summary>
-    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigOptions.Click
+    Private Sub btnConfigOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigOptions.Click
 
         CommonFunctions.SetForegroundWindow(SWAppObj.Frame.GetHwnd)
         SaveSettings()
@@ -725,7 +725,7 @@ Public Class FAutoDimension
         dlgGen.MDToolsDrawingSettings(oPartDoc, WELRITODrawingGenerator965.DrawingGenerator.DefaultPage.pgCavityInspection, Me, "")
         dlgGen = Nothing
         objSettings = New WELRITODrawingGenerator965.Settings().GetSettings()
-        FAutoDimension_Activated()
+        ShowSettings()
 
     End Sub
 

@@ -72,19 +72,19 @@ Module MAutoDim
     ''' </summary>
     Function evaluateCircleDia(ByVal val_Renamed As Object) As Double
         'Calculate decimal equivalent of the entered circle diameter 
-		Dim tempVien As String = Trim(val_Renamed)
-        If tempVien = "" Then
+		Dim strInput As String = Trim(val_Renamed)
+        If strInput = "" Then
             evaluateCircleDia = 0
         Else
             ' A plain numeric string, including a signed one such as "-5", returns here through
             ' implicit conversion and never reaches the dash split.
-            If IsNumeric(tempVien) Then
-                evaluateCircleDia = tempVien
+            If IsNumeric(strInput) Then
+                evaluateCircleDia = strInput
             Else
                 Dim numArray As String()
                 Dim wholeNoPart, fracNoPartNum, fracNoPartDem As String
                 'or 10-10/64 or 10/64.  assume all no are integer
-                numArray = Split(tempVien, "-")
+                numArray = Split(strInput, "-")
                 ' Exactly one dash gives two parts; no dash or several dashes fall through to the
                 ' simple-fraction branch below.
                 If UBound(numArray) = 1 Then
@@ -126,7 +126,7 @@ Module MAutoDim
                     End If
                 Else
                     'only fractional number
-                    numArray = Split(tempVien, "/")
+                    numArray = Split(strInput, "/")
                     ' A denominator of 0 passes these numeric checks, so the Double division below
                     ' yields Infinity, or NaN for 0/0, rather than raising an error.
                     If UBound(numArray) = 1 Then
