@@ -615,7 +615,7 @@ Partial Public Class CAutoDimImpl
                         ' apparent face equals the view's face letter are shown.
                         boolstat = oModelDocExtension.SelectByID2(oCavitySelectionSketchCollection(countK).Name & "@" & strPartName & "-" & countI & "@" & oDrgView.Name, "SKETCH", 0, 0, 0, False, 0, Nothing, 0)
                         If UCaseN(Trim(oCavityFaceNameCollection(countK))) = CurrentViewFace Then
-                            DrawingDocumentObj.unblankSketch()
+                            DrawingDocumentObj.UnblankSketch()
                         End If
 
                     Next countK
@@ -624,7 +624,7 @@ Partial Public Class CAutoDimImpl
 
                         boolstat = oModelDocExtension.SelectByID2(oFPSketchCollection(countK).Name & "@" & strPartName & "-" & countI & "@" & oDrgView.Name, "SKETCH", 0, 0, 0, False, 0, Nothing, 0)
                         If oFPSketchCollectionFaceName(countK).ToString.ToUpper = CurrentViewFace Then
-                            DrawingDocumentObj.unblankSketch()
+                            DrawingDocumentObj.UnblankSketch()
                         End If
 
                     Next countK
@@ -679,7 +679,7 @@ Partial Public Class CAutoDimImpl
                         boolstat = oModelDocExtension.SelectByID2(oCavitySelectionSketchCollection(countK).Name & "@" & strPartName & "-" & countI & "@" & oDrgView.Name, "SKETCH", 0, 0, 0, False, 0, Nothing, 0)
 
                         If UCaseN(Trim(oCavityFaceNameCollection(countK))) = CurrentViewFace Then
-                            DrawingDocumentObj.blankSketch()
+                            DrawingDocumentObj.BlankSketch()
                         End If
 
                     Next countK
@@ -689,7 +689,7 @@ Partial Public Class CAutoDimImpl
                         boolstat = oModelDocExtension.SelectByID2(oFPSketchCollection(countK).Name & "@" & strPartName & "-" & countI & "@" & oDrgView.Name, "SKETCH", 0, 0, 0, False, 0, Nothing, 0)
 
                         If oFPSketchCollectionFaceName(countK).ToString.ToUpper = CurrentViewFace Then
-                            DrawingDocumentObj.blankSketch()
+                            DrawingDocumentObj.BlankSketch()
                         End If
 
                     Next countK

@@ -2,7 +2,7 @@ Imports VESTReadCavityData965.Extensions
 Imports SolidWorks.Interop.sldworks
 Imports VESTDrawingGenerator965
 Imports VESTDrawingGenerator965.CommonEnumsAndFunctions
-Imports VESTLocalization
+Imports VestLocalization
 
 Partial Public Class CAutoDimImpl
 

@@ -142,7 +142,7 @@ Partial Public Class CAutoDimImpl
             ' Probing starts at Index 4, so the first try sits 4% of the way from the origin
             ' toward the next point rather than on the corner itself.
             boolstat = False
-            Index = 4
+            index = 4
             ' Graphics updates are switched on only for the zoom to the whole outline and the
             ' redraw, then switched off again. The same on, zoom, redraw, off sequence comes
             ' before every edge probe below.
@@ -163,9 +163,9 @@ Partial Public Class CAutoDimImpl
             ' Walks along the view's Y from the origin corner and selects the first edge found.
             ' Append is False, so this edge replaces any earlier selection and becomes the base of
             ' the chain. The loop gives up after Index 99, making at most 96 tries.
-            While boolstat = False And Index < 100
-                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
-                Index = Index + 1
+            While boolstat = False And index < 100
+                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0), oOriginInView.ArrayData(1) + (index * dimIncre), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
+                index = index + 1
             End While
             ' notFound decides whether any dimension is tried in this pass. When no edge is found,
             ' the cavity loop is skipped and no cavity is recorded as missing.
@@ -414,7 +414,7 @@ Partial Public Class CAutoDimImpl
                         ' by the later pass or by other views.
                         BlockLengthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
@@ -423,12 +423,12 @@ Partial Public Class CAutoDimImpl
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
-                        While boolstat = False And Index < 100
+                        While boolstat = False And index < 100
                             ' Probes at oOtherEdge's view X along the same Y steps as the
                             ' base-edge search. Append is True, so the block's other edge is added
                             ' to the selection the chain holds.
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
 
                         If boolstat = True Then
@@ -467,14 +467,14 @@ Partial Public Class CAutoDimImpl
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = True Then
                         BlockWidthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
                         DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
                         DrawingDocumentObj.GraphicsRedraw2()
                         DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
-                        While boolstat = False And Index < 100
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                        While boolstat = False And index < 100
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
@@ -518,16 +518,16 @@ Partial Public Class CAutoDimImpl
                 ' firstTime is reset because a new chain begins here.
                 firstTime = True
                 boolstat = False
-                Index = 4
+                index = 4
                 DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
                 DrawingDocumentObj.GraphicsRedraw2()
                 DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
-                While boolstat = False And Index < 100
+                While boolstat = False And index < 100
                     ' Reselects the base edge by the same probe with Append False, replacing
                     ' whatever selection the first chain left behind.
-                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
-                    Index = Index + 1
+                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0), oOriginInView.ArrayData(1) + (index * dimIncre), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
+                    index = index + 1
                 End While
                 If boolstat = True Then
                     notFound = False
@@ -566,7 +566,7 @@ Partial Public Class CAutoDimImpl
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) = True Then
                         BlockLengthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
@@ -575,9 +575,9 @@ Partial Public Class CAutoDimImpl
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
-                        While boolstat = False And Index < 100
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                        While boolstat = False And index < 100
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
 
                         If boolstat = True Then
@@ -613,14 +613,14 @@ Partial Public Class CAutoDimImpl
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = True Then
                         BlockWidthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
                         DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                         DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
                         DrawingDocumentObj.GraphicsRedraw2()
                         DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
-                        While boolstat = False And Index < 100
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (Index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                        While boolstat = False And index < 100
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOtherEdge.ArrayData(0), oOriginInView.ArrayData(1) + (index * dimIncre), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
                         If boolstat = True Then
                             DrawingDocumentObj.ViewZoomTo2((dZoomCenterX - 0.001), (dZoomCenterY - 0.001), 0, (dZoomCenterX + 0.001), (dZoomCenterY + 0.001), 0)
@@ -715,7 +715,7 @@ Partial Public Class CAutoDimImpl
 
             DrawingDocumentObj.ActivateView(oDrgView.Name)
             boolstat = False
-            Index = 4
+            index = 4
             With DrawingDocumentObj.ActiveView
                 .EnableGraphicsUpdate = True
             End With
@@ -727,9 +727,9 @@ Partial Public Class CAutoDimImpl
             End With
             ' Probes along view X at origin Y with Append False to get the base edge of the Y
             ' chain.
-            While boolstat = False And Index < 100
-                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
-                Index = Index + 1
+            While boolstat = False And index < 100
+                boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
+                index = index + 1
             End While
             If boolstat = True Then
                 notFound = False
@@ -946,7 +946,7 @@ Partial Public Class CAutoDimImpl
                         ' again.
                         BlockLengthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
 
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
@@ -956,11 +956,11 @@ Partial Public Class CAutoDimImpl
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
-                        While boolstat = False And Index < 100
+                        While boolstat = False And index < 100
                             ' Probes along view X at oOtherEdge's view Y with Append True, adding
                             ' the block's other edge to the Y chain that has already started.
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
 
                         If boolstat = True Then
@@ -998,7 +998,7 @@ Partial Public Class CAutoDimImpl
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = False Then
                         BlockWidthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
@@ -1008,9 +1008,9 @@ Partial Public Class CAutoDimImpl
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
-                        While boolstat = False And Index < 100
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                        While boolstat = False And index < 100
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
 
                         If boolstat = True Then
@@ -1053,15 +1053,15 @@ Partial Public Class CAutoDimImpl
 
                 DrawingDocumentObj.ActivateView(oDrgView.Name)
                 boolstat = False
-                Index = 4
+                index = 4
                 DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = True
                 DrawingDocumentObj.ViewZoomTo2(vOutLine(0), vOutLine(1), 0, vOutLine(2), vOutLine(3), 0)
                 DrawingDocumentObj.GraphicsRedraw2()
                 DrawingDocumentObj.ActiveView.EnableGraphicsUpdate = False
-                While boolstat = False And Index < 100
+                While boolstat = False And index < 100
                     ' Same base-edge probe along view X as at the start of the Y pass.
-                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
-                    Index = Index + 1
+                    boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOriginInView.ArrayData(1), oOriginInView.ArrayData(2), False, 0, Nothing, 0)
+                    index = index + 1
                 End While
 
                 '************************************************
@@ -1115,7 +1115,7 @@ Partial Public Class CAutoDimImpl
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) = False Then
                         BlockLengthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
 
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
@@ -1125,9 +1125,9 @@ Partial Public Class CAutoDimImpl
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
-                        While boolstat = False And Index < 100
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                        While boolstat = False And index < 100
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
 
                         If boolstat = True Then
@@ -1166,7 +1166,7 @@ Partial Public Class CAutoDimImpl
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockWidthPoint, oBlockOriginPoint) = False Then
                         BlockWidthDimensioned = True
                         boolstat = False
-                        Index = 4
+                        index = 4
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = True
                         End With
@@ -1176,9 +1176,9 @@ Partial Public Class CAutoDimImpl
                         With DrawingDocumentObj.ActiveView
                             .EnableGraphicsUpdate = False
                         End With
-                        While boolstat = False And Index < 100
-                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (Index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
-                            Index = Index + 1
+                        While boolstat = False And index < 100
+                            boolstat = oModelDocExtension.SelectByID2("", "EDGE", oOriginInView.ArrayData(0) + (index * dimIncre), oOtherEdge.ArrayData(1), oOriginInView.ArrayData(2), True, 0, Nothing, 0)
+                            index = index + 1
                         End While
 
                         If boolstat = True Then

@@ -192,7 +192,7 @@ Public Class FAutoDimension
     Private Sub FAutoDimension_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
         Try
-            CommonFunctions.SetForegroundWindow(SWAppObj.Frame.GetHwnd)
+            CommonFunctions.SetForegroundWindow(SWAppObj.Frame.GetHWnd)
             myInstance.Dispose()
             myInstance = Nothing
             SWAppObj = Nothing
@@ -216,7 +216,7 @@ Public Class FAutoDimension
     ''' SWAppObj must already be set.
     ''' </summary>
     Public Sub ShowForm()
-        Show(New SolidWorksWindow(SWAppObj.Frame.GetHwnd()))
+        Show(New SolidWorksWindow(SWAppObj.Frame.GetHWnd()))
     End Sub
 
     Private Sub CmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdCancel.Click
@@ -719,7 +719,7 @@ Public Class FAutoDimension
     ''' </summary>
     Private Sub btnConfigOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigOptions.Click
 
-        CommonFunctions.SetForegroundWindow(SWAppObj.Frame.GetHwnd)
+        CommonFunctions.SetForegroundWindow(SWAppObj.Frame.GetHWnd)
         SaveSettings()
         Dim dlgGen As New WELRITODrawingGenerator965.DrawingGenerator(SWAppObj)
         dlgGen.MDToolsDrawingSettings(oPartDoc, WELRITODrawingGenerator965.DrawingGenerator.DefaultPage.pgCavityInspection, Me, "")
