@@ -26,15 +26,15 @@ Partial Public Class CAutoDimImpl
     ''' nearer the far side are deferred to a second chain on the same base edge.
     ''' </summary>
     Private Sub DimesionFaceB()
-        Dim strViewType As String
+        Dim strViewName As String
         Dim oCavityNameOtherSide As Collection
         Dim dZoomCenterX As Double
         Dim dZoomCenterY As Double
 
         ' Both names pass through UCaseN before they are compared, so only view "B" is
         ' processed; any other view returns before anything is selected or added.
-        strViewType = MAutoDim.GetMDToolsViewName(SWAppObj, oDrgView)
-        If UCaseN(strViewType) <> UCaseN("B") Then
+        strViewName = MAutoDim.GetMDToolsViewName(SWAppObj, oDrgView)
+        If UCaseN(strViewName) <> UCaseN("B") Then
             Return
         End If
 
@@ -86,7 +86,7 @@ Partial Public Class CAutoDimImpl
         ' Below, only the signs of YDir (this pass) and XDir (second pass) are tested, to
         ' choose between the origin line and the far-point line when placing dimension text;
         ' YDir also builds the direction point next.
-        GetManifoldAxisInDrawingView(SWAppObj, oTransform, strViewType, XDir, YDir)
+        GetManifoldAxisInDrawingView(SWAppObj, oTransform, strViewName, XDir, YDir)
 
         ' The point (0, YDir, 0) in view space is taken back to model space; paired with
         ' oTPt2, the model image of the view origin, it gives GetNextPointInBlock the view's Y
@@ -430,7 +430,7 @@ Partial Public Class CAutoDimImpl
             ' only while BlockLengthDimensioned is False, only after this chain has a
             ' dimension (Not firstTime), and only when IsBlockDimensionAlongXDirInThisView is
             ' True.
-            If strFaceTOPutBlockLength = strViewType And Not BlockLengthDimensioned Then
+            If strFaceTOPutBlockLength = strViewName And Not BlockLengthDimensioned Then
                 If Not firstTime Then
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) Then
                         boolstat = False
@@ -484,7 +484,7 @@ Partial Public Class CAutoDimImpl
 
             ' Same as the length case but tested with oBlockHeightPoint; it probes the same
             ' opposite-edge line, since oOtherEdge was built from the length point.
-            If strFaceTOPutBlockHeight = strViewType And Not BlockHeightDimensioned Then
+            If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
                 If Not firstTime Then
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockHeightPoint, oBlockOriginPoint) Then
                         boolstat = False
@@ -607,7 +607,7 @@ Partial Public Class CAutoDimImpl
                 ' Unlike the first chain, no Not firstTime test guards the block edges here:
                 ' when nothing was deferred, firstTime is still True and a found edge makes
                 ' this block call AddOrdinateDimension itself with type 3.
-                If strFaceTOPutBlockLength = strViewType And Not BlockLengthDimensioned Then
+                If strFaceTOPutBlockLength = strViewName And Not BlockLengthDimensioned Then
 
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) Then
                         boolstat = False
@@ -657,7 +657,7 @@ Partial Public Class CAutoDimImpl
 
                 ' The height block follows the same rules; if the length block already made
                 ' the call, firstTime is False and the height edge is only appended.
-                If strFaceTOPutBlockHeight = strViewType And Not BlockHeightDimensioned Then
+                If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
 
 
                     If IsBlockDimensionAlongXDirInThisView(oTransform, oBlockHeightPoint, oBlockOriginPoint) Then
@@ -1047,7 +1047,7 @@ Partial Public Class CAutoDimImpl
             ' On this axis the block length is taken only when
             ' IsBlockDimensionAlongXDirInThisView is False, the opposite of the first axis, so
             ' a view handles the length in at most one of its two passes.
-            If strFaceTOPutBlockLength = strViewType And Not BlockLengthDimensioned Then
+            If strFaceTOPutBlockLength = strViewName And Not BlockLengthDimensioned Then
                 If Not firstTime Then
                     If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) Then
                         boolstat = False
@@ -1100,7 +1100,7 @@ Partial Public Class CAutoDimImpl
 
             ' The height is tried under the same conditions; on success its edge stays
             ' appended and BlockHeightDimensioned is set.
-            If strFaceTOPutBlockHeight = strViewType And Not BlockHeightDimensioned Then
+            If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
                 If Not firstTime Then
 
 
@@ -1202,7 +1202,7 @@ Partial Public Class CAutoDimImpl
             ' With no firstTime gate, if nothing was deferred a found length edge calls
             ' AddOrdinateDimension with type 2, text at the opposite-edge line's view Y and X
             ' picked from the far point or origin by XDir's sign.
-            If strFaceTOPutBlockLength = strViewType And Not BlockLengthDimensioned Then
+            If strFaceTOPutBlockLength = strViewName And Not BlockLengthDimensioned Then
                 If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockLengthPoint, oBlockOriginPoint) Then
                     boolstat = False
                     index = 4
@@ -1250,7 +1250,7 @@ Partial Public Class CAutoDimImpl
             End If
 
             ' The height is handled the same way, on the same opposite-edge line.
-            If strFaceTOPutBlockHeight = strViewType And Not BlockHeightDimensioned Then
+            If strFaceTOPutBlockHeight = strViewName And Not BlockHeightDimensioned Then
 
                 If Not IsBlockDimensionAlongXDirInThisView(oTransform, oBlockHeightPoint, oBlockOriginPoint) Then
                     boolstat = False

@@ -297,7 +297,6 @@ Friend Class CCavityList
         ReDim mvarIsDimensionedFromThisCav(mvarCount)
         ReDim mvarIsToBeDimensionedFrom(mvarCount)
         ReDim mvarQuantity(mvarCount)
-        Dim dummy(mvarCount) As Object
     End Sub
 
     Public Sub New()
